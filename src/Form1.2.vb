@@ -38,13 +38,13 @@ Partial Public Class Form1
     Public WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
     Public WithEvents RestartDUMbToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents ExitProgramNotRecommendedToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents Timer2 As Timer
+    Public WithEvents Timer2 As System.Windows.Forms.Timer
     Public WithEvents Lts As Label
     Public WithEvents LD As Label
     Public WithEvents Ltu1 As Label
     Public WithEvents Ldu1 As Label
     Public WithEvents Ldl1 As Label
-    Public WithEvents Timer3 As Timer
+    Public WithEvents Timer3 As System.Windows.Forms.Timer
     Public WithEvents Ltl1 As Label
     Public WithEvents Ladu1 As Label
     Public WithEvents Ltt1 As Label

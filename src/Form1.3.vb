@@ -111,6 +111,7 @@ Partial Public Class Form1
             Timer2.Enabled = True
             ' With Blocking off, sends on UDPupSec return at once instead of waiting.
             UDPupSec.Client.Blocking = False
+            UDPupSec.EnableBroadcast = True
             UDPupSec.Client.SendBufferSize = 32768
 
         Catch ex As Exception

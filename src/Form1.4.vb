@@ -9,9 +9,6 @@ Imports System.Threading
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private MB As Long
-    Private GB As Long
-
     'UpdateAmounts is called by tick, it manages
     'all the realtime calculations that the networks
     'current performance, plus the things you have

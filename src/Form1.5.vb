@@ -4,10 +4,6 @@ Imports System.Net
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Dim TB As Long
-
-    Public UpOff As Long
-
     ''' <summary>
     ''' Lays out the usage bars from GraphData. Controls named "PLabel_&lt;index&gt;_&lt;row&gt;"
     ''' are bars: row 0 goes on the top strip at y=116 and any other row on the bottom strip at

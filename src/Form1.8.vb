@@ -76,6 +76,7 @@ Partial Public Class Form1
                 ' send; the failed update is not resent.
                 UDPupSec.Client.Close()
                 UDPupSec = New UdpClient
+                UDPupSec.EnableBroadcast = True
                 UDPupSec.Client.Blocking = False
                 UDPupSec.Client.SendBufferSize = 32768
             End Try
@@ -91,6 +92,8 @@ Partial Public Class Form1
                 Exit Sub 'If we dont have a Gateway then we cant connect so exit
             End If
             Dim UDPclient As New UdpClient
+            ' A subnet broadcast needs SO_BROADCAST on Linux, or Send fails with "Access denied".
+            UDPclient.EnableBroadcast = True
             Dim broadcast As IPAddress 'To hold the broadcast address on the LAN to pass to UDP
             Dim UDPstring As String 'To hold the string that is to be sent over the network in UDP
             Dim EndPoint As System.Net.IPEndPoint 'Variable to hold the endpoint
@@ -108,7 +111,7 @@ Partial Public Class Form1
                 ' Every message ends with a timestamp and a comma because fields are comma
                 ' separated, so sent values must not contain commas.
                 Dim SendBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(UDPstring + System.DateTime.Now.ToString + ",") 'Converts composed text into bytes
-                broadcast = IPAddress.Parse("192.168.0.255") 'Creates the broadcast address
+                broadcast = IPAddress.Parse(LanIP & "255") 'Creates the broadcast address
                 EndPoint = New IPEndPoint(broadcast, SendPort) 'Sets the endpoint
                 Dim Succeeded As Integer = UDPclient.Send(SendBytes, SendBytes.Length, EndPoint) 'Sends the actual ping
                 'Accounting for UDP Packet Sent size:

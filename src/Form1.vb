@@ -56,7 +56,7 @@ Partial Public Class Form1
     ''' </summary>
     Dim DumC(14, 8) As String
     Dim Dsec, Usec As Long
-    Dim DumCs, Backup, Used, ToGo, MACNum As Integer
+    Public DumCs, Backup, Used, ToGo, MACNum As Integer
     Public AppRestart, First, ConnCheck, Connected, FirstRun, Router As Boolean
     Public Rday(1), GMA, CompName, ResetDate, Allowance(1), TimeLimit(1), DateToday As String
     Public NetIntDev, LanIP As String

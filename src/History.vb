@@ -57,6 +57,41 @@ Public Class History
 #Region "Graphing"
 
     ''' <summary>
+    ''' Works out Users and each user's month totals from hF1.HistoryData, whose columns are the
+    ''' days of the year, then builds the 31 day bars Blanker_1 to Blanker_31, each holding one
+    ''' Label_<user>_<n> segment per user, and shows this month.
+    ''' </summary>
+    Private Sub hLoadUp()
+        TheDate = New Date(Date.Today.Year, Date.Today.Month, 1)
+        For x As Integer = 1 To 15
+            If hF1.HistoryData(x, 0) <> "0" And hF1.HistoryData(x, 0) <> Nothing Then Users = x
+        Next
+        For y As Integer = 0 To Users
+            For m As Integer = 1 To 12
+                For d As Integer = New Date(TheDate.Year, m, 1).DayOfYear To New Date(TheDate.Year, m, Date.DaysInMonth(TheDate.Year, m)).DayOfYear
+                    Months(y, m - 1) += CLng(hF1.HistoryData(y, d))
+                Next
+            Next
+        Next
+        For n As Integer = 1 To 31
+            Dim Blanker As New Panel
+            Blanker.Name = "Blanker_" & n
+            Blanker.BackColor = Color.Transparent
+            For y As Integer = 0 To Users
+                Dim Segment As New Label
+                Segment.Name = "Label_" & y & "_" & n
+                Segment.BackColor = hF1.UsersColours(y)
+                AddHandler Segment.MouseEnter, AddressOf Label_Hover
+                AddHandler Segment.Click, AddressOf Label_Click
+                AddHandler Segment.MouseLeave, Sub() Label1.Visible = False
+                Blanker.Controls.Add(Segment)
+            Next
+            Me.Controls.Add(Blanker)
+        Next
+        CalcGraph()
+    End Sub
+
+    ''' <summary>
     ''' The year view hides month navigation; clicking a month's bar returns to the month view.
     ''' </summary>
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click

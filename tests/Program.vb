@@ -1,0 +1,112 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' Starts the real Form1 beside the test runner (Application.StartupPath) and reaches its
+''' private parts by name.
+''' </summary>
+Public Module Program
+    Public ReadOnly Here As String = Application.StartupPath
+    Public Const GMA As String = "02-00-00-09-00-01"
+    Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    ''' <summary>Removes every file the program writes beside the exe.</summary>
+    Public Sub Clean()
+        For Each F As String In Directory.GetFiles(Here)
+            Dim N As String = Path.GetFileName(F)
+            If N = "Settings" Or N = "New" Or N.StartsWith(GMA) Or N.StartsWith("Log_") Then File.Delete(F)
+        Next
+        If Directory.Exists(Here & "/Backup") Then Directory.Delete(Here & "/Backup", True)
+        Dim RK = My.Computer.Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
+        RK.DeleteValue("DUMbasic", False)
+    End Sub
+
+    ''' <summary>Writes the three files a finished first run leaves: Settings, account, history.</summary>
+    Public Sub Seed(Optional Account As String = Nothing, Optional Methods As String = "0")
+        Dim Colours As String = ""
+        For I As Integer = 0 To 15
+            Colours &= vbCrLf & (&H7F0000FF + I * 256).ToString
+        Next
+        File.WriteAllText(Here & "/Settings", System.Net.Dns.GetHostName & vbCrLf & "lan0" & vbCrLf & "10.9.0." & vbCrLf & "False" & vbCrLf & Methods & vbCrLf & Methods & vbCrLf & "0#0#False" & vbCrLf & "1" & vbCrLf & "-16711936" & Colours & vbCrLf & "True" & vbCrLf & "SpareSlot" & vbCrLf)
+        If Account Is Nothing Then Account = Line("0", CStr(Date.Today.AddDays(10)), "50", "0", "00:00", "00:00", "1000", "200", "0", "0", CStr(Date.Today), "Spare Data Slot", "95", "0", "")
+        File.WriteAllText(Here & "/" & GMA, Account)
+        Dim H As New Text.StringBuilder
+        For U As Integer = 0 To 15
+            For D As Integer = 0 To 366
+                H.Append(If(D = 0 And U = 0, System.Net.Dns.GetHostName, "0") & vbCrLf)
+            Next
+            H.Append(vbCrLf & "-" & vbCrLf)
+        Next
+        File.WriteAllText(Here & "/" & GMA & "_H-" & Date.Today.Year, H.ToString)
+    End Sub
+
+    Public Function Line(ParamArray Parts() As String) As String
+        Return String.Join(vbCrLf, Parts) & vbCrLf
+    End Function
+
+    ''' <summary>Shows a new Form1, as the program's Sub Main does, and lets it load.</summary>
+    Public Function Start() As DUMbasic.Form1
+        Dim F As New DUMbasic.Form1
+        F.Show()
+        Pump(300)
+        Return F
+    End Function
+
+    ''' <summary>Closes the form the way an update does, so no exit question is asked.</summary>
+    Public Sub [Stop](F As DUMbasic.Form1)
+        Try
+            F.UDPbr.Client.Close()
+        Catch ex As Exception
+        End Try
+        F.UDPbr = Nothing
+        F.Connected = False
+        F.Updated = True
+        F.Close()
+        F.Dispose()
+        Pump(100)
+    End Sub
+
+    Public Sub Pump(Ms As Integer)
+        Dim Until As Date = Date.Now.AddMilliseconds(Ms)
+        Do While Date.Now < Until
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>Pumps until the condition holds, for at most Seconds.</summary>
+    Public Function WaitFor(Condition As Func(Of Boolean), Optional Seconds As Integer = 15) As Boolean
+        Dim Until As Date = Date.Now.AddSeconds(Seconds)
+        Do Until Condition()
+            If Date.Now > Until Then Return False
+            Pump(50)
+        Loop
+        Return True
+    End Function
+
+    Public Function GetF(O As Object, Name As String) As Object
+        Return O.GetType.GetField(Name, Flags).GetValue(O)
+    End Function
+
+    Public Sub SetF(O As Object, Name As String, Value As Object)
+        O.GetType.GetField(Name, Flags).SetValue(O, Value)
+    End Sub
+
+    Public Function CallM(O As Object, Name As String, ParamArray Args() As Object) As Object
+        Return O.GetType.GetMethod(Name, Flags).Invoke(O, Args)
+    End Function
+
+    ''' <summary>Runs one second of the main timer, as Timer1 does.</summary>
+    Public Sub Tick(F As DUMbasic.Form1)
+        CallM(F, "Timer1_Tick", F, EventArgs.Empty)
+    End Sub
+
+    Public Function Settings(F As DUMbasic.Form1) As DUMbasic.Settings
+        Return GetF(F, "SettingsForm")
+    End Function
+
+    Public Function Log() As String
+        Dim Name As String = Here & "/Log_" & Date.Now.Year & "-" & Date.Now.Month & "-" & Date.Now.Day & ".txt"
+        Return If(File.Exists(Name), File.ReadAllText(Name), "")
+    End Function
+End Module
