@@ -9,6 +9,7 @@ Partial Public Class Form1
                 ResetDate = SettingsForm.sResetDate
                 Rday(0) = SettingsForm.sRday(0)
                 Allowance = SettingsForm.sAllowance
+                TimeLimit = SettingsForm.sTimeLimit
                 WIL = SettingsForm.sWIL
             ElseIf Change = "ResetAllow" Then
                 If FirstRun = True Then

@@ -22,6 +22,11 @@ Partial Public Class Form1
         HistoryForm.hF1 = Me
         Ldu2.Parent = Label11
         Ldl2.Parent = Label11
+        ' Turns form coordinates into Label11-relative ones after the reparenting, once.
+        Ldu2.Top -= Label11.Top
+        Ldu2.Left -= Label11.Left
+        Ldl2.Top -= Label11.Top
+        Ldl2.Left -= Label11.Left
         Label11.Width = 0
         Dim dumnum As Integer
         Dim Proc As Process
@@ -266,12 +271,6 @@ Partial Public Class Form1
 
         End Try
 
-        ' Turns form coordinates into Label11-relative ones after the reparenting in Form1_Load.
-        ' This runs on every call, outside the Try.
-        Ldu2.Top -= Label11.Top
-        Ldu2.Left -= Label11.Left
-        Ldl2.Top -= Label11.Top
-        Ldl2.Left -= Label11.Left
     End Sub
     Private Sub PLabel_Enter(ByVal sender As Object, ByVal e As EventArgs)
         Dim SenderName As String = CType(sender, Control).Name
