@@ -337,6 +337,7 @@ Partial Public Class Form1
         ' Restarts the broadcast countdown at 5 minutes.
         Timer3.Interval = 300000
         If Updating = False And Connected = True And GMA <> Nothing And Pinging = False Then
+            BeginServerUpdate()
             UDPpingLAN = New Threading.Thread(AddressOf UDP_Send)
             ' Pinging is set before the thread starts, so a second click cannot start another
             ' sender.

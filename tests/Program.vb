@@ -54,12 +54,16 @@ Public Module Program
 
     ''' <summary>Closes the form the way an update does, so no exit question is asked.</summary>
     Public Sub [Stop](F As DUMbasic.Form1)
+        ' The form's own threads end by invoking on it, so they finish first.
+        WaitFor(Function() Not F.Pinging And Not F.Replying And Not {F.WebUpdater, F.tRouterMAC, F.UDPpingLAN}.Any(Function(T) T IsNot Nothing AndAlso T.IsAlive), 20)
         Try
             F.UDPbr.Client.Close()
         Catch ex As Exception
         End Try
         F.UDPbr = Nothing
         F.Connected = False
+        If Closer IsNot Nothing Then Closer.Dispose()
+        Closer = Nothing
         F.Updated = True
         F.Close()
         F.Dispose()
@@ -103,6 +107,59 @@ Public Module Program
 
     Public Function Settings(F As DUMbasic.Form1) As DUMbasic.Settings
         Return GetF(F, "SettingsForm")
+    End Function
+
+    Public Boxes As New List(Of String)
+    Dim Answer As DialogResult
+    Dim Closer As System.Windows.Forms.Timer
+
+    ''' <summary>
+    ''' Answers each message box as it shows, keeping its text: a form timer ticks inside the
+    ''' box's modal loop.
+    ''' </summary>
+    Public Sub AnswerBoxes(Optional Result As DialogResult = DialogResult.OK)
+        Boxes.Clear()
+        Answer = Result
+        If Closer IsNot Nothing Then Closer.Dispose()
+        Closer = New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Closer.Tick, Sub()
+                                    For Each B As Form In Application.OpenForms.Cast(Of Form).ToList
+                                        If B.GetType.Name = "MessageBoxForm" AndAlso B.Visible Then
+                                            Boxes.Add(GetF(B, "msgbox_text"))
+                                            B.DialogResult = Answer
+                                        End If
+                                    Next
+                                End Sub
+        Closer.Start()
+    End Sub
+
+    ''' <summary>Sends one datagram to the form's socket from host b of the LAN stand-in.</summary>
+    Public Sub SendFromB(Message As String)
+        Dim P As New ProcessStartInfo("ip", "netns exec dumb bash -c ""printf %s \""$MSG\"" > $F; cat $F > /dev/udp/10.9.0.11/54345""")
+        P.UseShellExecute = False
+        P.EnvironmentVariables("MSG") = Message
+        ' cat writes the file in one go, so lines do not become datagrams of their own.
+        P.EnvironmentVariables("F") = Path.GetTempFileName
+        Process.Start(P).WaitForExit()
+        File.Delete(P.EnvironmentVariables("F"))
+    End Sub
+
+    ''' <summary>Downloads 300KB from the router's web server through the card, then waits.</summary>
+    Public Sub Traffic()
+        File.WriteAllBytes(Www & "/blob", New Byte(300000) {})
+        Dim Got = New System.Net.WebClient().DownloadData("http://www.dumbasic-updates.example/blob")
+        Pump(1000)
+    End Sub
+
+    Public ReadOnly Www As String = If(Environment.GetEnvironmentVariable("DUMLAN_WWW"), "/tmp/dumlan-www")
+
+    ''' <summary>Starts with the saved files and waits for the router's MAC.</summary>
+    Public Function Running(Optional Account As String = Nothing) As DUMbasic.Form1
+        Clean()
+        Seed(Account)
+        Dim F = Start()
+        Assert.True(WaitFor(Function() F.Router And F.GMA = GMA))
+        Return F
     End Function
 
     Public Function Log() As String
