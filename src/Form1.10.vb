@@ -124,6 +124,8 @@ Partial Public Class Form1
                 Doah = Doah & TimeString & " WebUpdateCheck Error: " & ex.Message & vbNewLine
             End If
         End Try
+        ' Lets Timer3 start the next check.
+        WebUpdating = False
     End Sub
     Private Sub EndUpdating()
         If UpdateNotify = "0" Then

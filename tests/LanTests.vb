@@ -53,6 +53,8 @@ Public Class LanTests
             Assert.Equal({"70", "5"}, F.Allowance)
             Assert.Equal({"01:00", "02:00"}, F.TimeLimit)
             Assert.True(WaitFor(Function() Settings(F).ComboBox3.Text = "70"))
+            ' Timer1 waits, or its listing could clear the rate before it is read.
+            F.Timer1.Enabled = False
             SendFromB("UpSec,host-x,2048,3072,")
             Dim DumC(,) As String = GetF(F, "DumC")
             Assert.True(WaitFor(Function() DumC(0, 7) = "2048"))

@@ -16,9 +16,13 @@ Public Module Program
             Dim N As String = Path.GetFileName(F)
             If N = "Settings" Or N = "New" Or N.StartsWith(GMA) Or N.StartsWith("Log_") Then File.Delete(F)
         Next
-        If Directory.Exists(Here & "/Backup") Then Directory.Delete(Here & "/Backup", True)
+        For Each D As String In {"/Backup", "/TmpUpdate"}
+            If Directory.Exists(Here & D) Then Directory.Delete(Here & D, True)
+        Next
+        ' The published version is older, so the update check at start finds nothing new.
+        File.WriteAllText(Www & "/DUMbasic_Version", "0")
         Dim RK = My.Computer.Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
-        RK.DeleteValue("DUMbasic", False)
+        RK.DeleteValue(Application.ProductName, False)
     End Sub
 
     ''' <summary>Writes the three files a finished first run leaves: Settings, account, history.</summary>
@@ -56,6 +60,7 @@ Public Module Program
     Public Sub [Stop](F As DUMbasic.Form1)
         ' The form's own threads end by invoking on it, so they finish first.
         WaitFor(Function() Not F.Pinging And Not F.Replying And Not {F.WebUpdater, F.tRouterMAC, F.UDPpingLAN}.Any(Function(T) T IsNot Nothing AndAlso T.IsAlive), 20)
+        Pump(500)
         Try
             F.UDPbr.Client.Close()
         Catch ex As Exception
@@ -65,7 +70,7 @@ Public Module Program
         If Closer IsNot Nothing Then Closer.Dispose()
         Closer = Nothing
         F.Updated = True
-        F.Close()
+        If Not F.IsDisposed Then F.Close()
         F.Dispose()
         Pump(100)
     End Sub
@@ -122,11 +127,13 @@ Public Module Program
         Answer = Result
         If Closer IsNot Nothing Then Closer.Dispose()
         Closer = New System.Windows.Forms.Timer With {.Interval = 100}
+        Dim Seen As New HashSet(Of Form)
         AddHandler Closer.Tick, Sub()
                                     For Each B As Form In Application.OpenForms.Cast(Of Form).ToList
-                                        If B.GetType.Name = "MessageBoxForm" AndAlso B.Visible Then
+                                        ' A box may run on a receive thread: it is answered on its own thread.
+                                        If B.GetType.Name = "MessageBoxForm" AndAlso B.IsHandleCreated AndAlso Seen.Add(B) Then
                                             Boxes.Add(GetF(B, "msgbox_text"))
-                                            B.DialogResult = Answer
+                                            B.BeginInvoke(New MethodInvoker(Sub() B.DialogResult = Answer))
                                         End If
                                     Next
                                 End Sub
@@ -144,21 +151,22 @@ Public Module Program
         File.Delete(P.EnvironmentVariables("F"))
     End Sub
 
-    ''' <summary>Downloads 300KB from the router's web server through the card, then waits.</summary>
+    ''' <summary>Sends 300KB from host b to this card, then waits a second.</summary>
     Public Sub Traffic()
-        File.WriteAllBytes(Www & "/blob", New Byte(300000) {})
-        Dim Got = New System.Net.WebClient().DownloadData("http://www.dumbasic-updates.example/blob")
+        Process.Start("ip", "netns exec dumb bash -c ""for i in 1 2 3 4 5; do dd if=/dev/zero bs=60000 count=1 status=none > /dev/udp/10.9.0.11/9; done""").WaitForExit()
         Pump(1000)
     End Sub
 
     Public ReadOnly Www As String = If(Environment.GetEnvironmentVariable("DUMLAN_WWW"), "/tmp/dumlan-www")
 
     ''' <summary>Starts with the saved files and waits for the router's MAC.</summary>
-    Public Function Running(Optional Account As String = Nothing) As DUMbasic.Form1
-        Clean()
-        Seed(Account)
+    Public Function Running(Optional Account As String = Nothing, Optional Fresh As Boolean = True) As DUMbasic.Form1
+        If Fresh Then
+            Clean()
+            Seed(Account)
+        End If
         Dim F = Start()
-        Assert.True(WaitFor(Function() F.Router And F.GMA = GMA))
+        Assert.True(WaitFor(Function() F.Router And F.GMA = GMA And F.ResetDate IsNot Nothing And Not F.WebUpdating))
         Return F
     End Function
 

@@ -1,0 +1,31 @@
+''' <summary>Issue: the update check against the update server stand-in.</summary>
+Public Class UpdateTests
+
+    <Fact>
+    Public Sub SameVersionStaysRefusedStaysNewerIsFetched()
+        Dim F = Running()
+        Try
+            File.WriteAllText(Www & "/DUMbasic_Version", F.VersionNo)
+            File.Copy(Here & "/DUMbasic.exe", Www & "/DUMbasic.exe", True)
+            F.WebUpdateCheck()
+            Assert.False(F.Updating)
+            Assert.False(Directory.Exists(Here & "/TmpUpdate"))
+            File.WriteAllText(Www & "/DUMbasic_Version", "9.0.0.0")
+            F.UpdateNotify = "1"
+            AnswerBoxes(DialogResult.No)
+            F.WebUpdateCheck()
+            Assert.False(F.Updating)
+            Assert.StartsWith("There is a new version of DUMbasic Available.", Boxes.Single)
+            ' Without the question the newer build is fetched, then the program exits to finish it
+            ' (here the Backup copy it starts is the test runner, which stops at once).
+            F.VersionNo = "1.0.0.0"
+            F.UpdateNotify = "0"
+            F.WebUpdateCheck()
+            Assert.True(F.Updating)
+            Assert.Equal(New FileInfo(Here & "/DUMbasic.exe").Length, New FileInfo(Here & "/TmpUpdate/DUMbasic.exe").Length)
+            Assert.True(File.Exists(Here & "/Backup/DUMbasic.exe"))
+        Finally
+            [Stop](F)
+        End Try
+    End Sub
+End Class
