@@ -119,8 +119,8 @@ Partial Public Class Form1
                     'And now this Seconds Up/Down amounts so that
                     'downloading/uploading can be paused for your part
                     'during certain time limit periods
-                    Dim local_linkUp As Long = Dsec
-                    Dim local_linkDown As Long = Usec
+                    Dim local_linkUp As Long
+                    Dim local_linkDown As Long
 
                     'speaking of LimitWindow, here's where it's calculated
                     'if the current time is not within the time-based limit
@@ -154,6 +154,9 @@ Partial Public Class Form1
 
                     '================================Down/Up Limites==========================================
 
+                    ' Only a second inside the time window counts in the rates and the alerts below.
+                    local_linkUp = Dsec
+                    local_linkDown = Usec
                     errdoingwhat = "Adding this second's RAW Down/Up amounts: "
                     ' The session totals live as text in TextBox1 and TextBox2. If that text is
                     ' not a number, Long.Parse throws and the tick is logged as an error.

@@ -9,6 +9,11 @@ Public Class LanTests
     Public Sub PingsAddRenameAndRefuseClients()
         Dim F = Running()
         Try
+            ' Contact Now broadcasts a ping, showing its state until the send is done.
+            CallM(F, "Button4_Click", F.Button4, EventArgs.Empty)
+            Assert.Equal("Contacting", F.Button4.Text)
+            Assert.True(WaitFor(Function() F.Button4.Text = "Contact Now" And F.Label10.Text = "LAN Broadcast in 5:00"))
+            Assert.DoesNotContain("UDP_Send Error", F.Doah & Log())
             Dim DumC(,) As String = GetF(F, "DumC")
             SendFromB(Ping("Waazuuup!", F.VersionNo, "host-x", Date.Now))
             Assert.True(WaitFor(Function() F.DumCs = 1))
@@ -61,6 +66,8 @@ Public Class LanTests
             Tick(F)
             Assert.Contains("host-x: 6.88KB  (2.1KB Today)", F.ListBox1.Items.Cast(Of String))
             Assert.Contains("Download: 2KB/s | Upload: 3KB/s", F.ListBox1.Items.Cast(Of String))
+            ' The bars were built again for the new clients; the days readout stays in its bar.
+            Assert.Equal(0, F.Ldu2.Top)
         Finally
             [Stop](F)
         End Try

@@ -115,9 +115,14 @@ Public Class MainWindowTests
         Try
             F.TimeLimit(0) = Date.Now.AddHours(2).ToString("HH:mm")
             F.TimeLimit(1) = Date.Now.AddHours(3).ToString("HH:mm")
-            Dim Before As Long = F.DownUsed
+            ' Already past the 1MB alert, an uncounted second raises no alert either.
+            F.AlertType = "2"
+            F.AlertAmount = "1"
+            F.DownUsed = 1048576 + 1000
+            AnswerBoxes()
             Traffic()
-            Assert.Equal(Before, F.DownUsed)
+            Assert.Equal(1048576 + 1000, F.DownUsed)
+            Assert.Empty(Boxes)
             F.TimeLimit(0) = "00:00"
             F.TimeLimit(1) = "00:00"
             Traffic()

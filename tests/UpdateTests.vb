@@ -10,6 +10,8 @@ Public Class UpdateTests
             F.WebUpdateCheck()
             Assert.False(F.Updating)
             Assert.False(Directory.Exists(Here & "/TmpUpdate"))
+            ' Timer3 may start the next check.
+            Assert.False(F.WebUpdating)
             File.WriteAllText(Www & "/DUMbasic_Version", "9.0.0.0")
             F.UpdateNotify = "1"
             AnswerBoxes(DialogResult.No)
