@@ -166,7 +166,7 @@ Public Module Program
             Seed(Account)
         End If
         Dim F = Start()
-        Assert.True(WaitFor(Function() F.Router And F.GMA = GMA And F.ResetDate IsNot Nothing And Not F.WebUpdating))
+        Assert.True(WaitFor(Function() F.Router AndAlso F.GMA = GMA AndAlso F.ResetDate IsNot Nothing AndAlso Not F.WebUpdating AndAlso Not F.tRouterMAC.IsAlive AndAlso Not F.Pinging))
         Return F
     End Function
 
