@@ -10,6 +10,8 @@ Partial Public Class Form1
 
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Before any message box below lets Timer1 tick: a subnet broadcast needs SO_BROADCAST.
+        UDPupSec.EnableBroadcast = True
 
         Me.Icon = My.Resources.DUMicon16
         NotifyIcon1.Icon = My.Resources.DUMicon16
@@ -116,7 +118,6 @@ Partial Public Class Form1
             Timer2.Enabled = True
             ' With Blocking off, sends on UDPupSec return at once instead of waiting.
             UDPupSec.Client.Blocking = False
-            UDPupSec.EnableBroadcast = True
             UDPupSec.Client.SendBufferSize = 32768
 
         Catch ex As Exception
