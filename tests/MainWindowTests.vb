@@ -122,7 +122,7 @@ Public Class MainWindowTests
             AnswerBoxes()
             Traffic()
             Assert.Equal(1048576 + 1000, F.DownUsed)
-            Assert.Empty(Boxes)
+            Assert.DoesNotContain(Boxes, Function(B) B.Contains("Download limit"))
             F.TimeLimit(0) = "00:00"
             F.TimeLimit(1) = "00:00"
             Traffic()

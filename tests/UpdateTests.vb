@@ -1,13 +1,20 @@
 ''' <summary>Issue: the update check against the update server stand-in.</summary>
 Public Class UpdateTests
 
+    ''' <summary>Runs the check on a thread of its own, as Timer3 and the start do.</summary>
+    Sub Check(F As DUMbasic.Form1)
+        Dim T As New Threading.Thread(AddressOf F.WebUpdateCheck)
+        T.Start()
+        Assert.True(WaitFor(Function() Not T.IsAlive, 30))
+    End Sub
+
     <Fact>
     Public Sub SameVersionStaysRefusedStaysNewerIsFetched()
         Dim F = Running()
         Try
             File.WriteAllText(Www & "/DUMbasic_Version", F.VersionNo)
             File.Copy(Here & "/DUMbasic.exe", Www & "/DUMbasic.exe", True)
-            F.WebUpdateCheck()
+            Check(F)
             Assert.False(F.Updating)
             Assert.False(Directory.Exists(Here & "/TmpUpdate"))
             ' Timer3 may start the next check.
@@ -15,14 +22,14 @@ Public Class UpdateTests
             File.WriteAllText(Www & "/DUMbasic_Version", "9.0.0.0")
             F.UpdateNotify = "1"
             AnswerBoxes(DialogResult.No)
-            F.WebUpdateCheck()
+            Check(F)
             Assert.False(F.Updating)
             Assert.StartsWith("There is a new version of DUMbasic Available.", Boxes.Single)
             ' Without the question the newer build is fetched, then the program exits to finish it
             ' (here the Backup copy it starts is the test runner, which stops at once).
             F.VersionNo = "1.0.0.0"
             F.UpdateNotify = "0"
-            F.WebUpdateCheck()
+            Check(F)
             Assert.True(F.Updating)
             Assert.Equal(New FileInfo(Here & "/DUMbasic.exe").Length, New FileInfo(Here & "/TmpUpdate/DUMbasic.exe").Length)
             Assert.True(File.Exists(Here & "/Backup/DUMbasic.exe"))
