@@ -24,7 +24,7 @@ Public Class UpdateTests
             AnswerBoxes(DialogResult.No)
             Check(F)
             Assert.False(F.Updating)
-            Assert.StartsWith("There is a new version of DUMbasic Available.", Boxes.Single)
+            Assert.Single(Boxes, Function(B) B.StartsWith("There is a new version of DUMbasic Available."))
             ' Without the question the newer build is fetched, then the program exits to finish it
             ' (here the Backup copy it starts is the test runner, which stops at once).
             F.VersionNo = "1.0.0.0"
