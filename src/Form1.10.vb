@@ -71,7 +71,7 @@ Partial Public Class Form1
 
                     Else
                         VersionNo = WebVersion.ToString
-                        Exit Sub
+                        Exit Try
                     End If
                 End If
                 Updating = True

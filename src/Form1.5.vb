@@ -307,7 +307,7 @@ Partial Public Class Form1
                 End If
 
                 ' On a hostname mismatch the new name is adopted. If the user says this is not a
-                ' new computer, a "HostChange" message carrying the current totals is queued.
+                ' new computer, FileMACLoad queues a "HostChange" message from the old name.
                 If CompName <> Dns.GetHostName Then
                     Dim TempString As String = CompName
                     CompName = Dns.GetHostName
@@ -316,7 +316,7 @@ Partial Public Class Form1
                     Me.Focus()
                     Dim SelectedUser As MsgBoxResult = MsgBox("This Computer's Hostname has changed." & vbCrLf & "Is This a new computer?", MsgBoxStyle.YesNo, "Add new User to Account?")
                     If SelectedUser = MsgBoxResult.No Then
-                        MessageBuffer = "HostChange," & VersionNo & "," & GMA & "," & CompName & "," & DownUsed & "," & DownToday & "," & UpUsed & "," & UpToday & "," & CompName & ","
+                        OldCompName = TempString
                     End If
                 End If
                 SettingsForm.CBUpdate.SelectedIndex = CInt(UpdateNotify)
@@ -405,6 +405,11 @@ Partial Public Class Form1
                 ' A buffer shorter than two characters counts as empty.
                 If MessageBuffer.Length < 2 Then
                     MessageBuffer = vbNullString
+                End If
+                ' Sent with the account's totals, so queued once they are loaded.
+                If OldCompName <> Nothing Then
+                    MessageBuffer = "HostChange," & VersionNo & "," & GMA & "," & OldCompName & "," & DownUsed & "," & DownToday & "," & UpUsed & "," & UpToday & "," & CompName & ","
+                    OldCompName = Nothing
                 End If
 
                 ' The totals start from this computer's counters, and every other computer's

@@ -140,6 +140,8 @@ Partial Public Class Form1
                                         End If
                                     Next
                                     Doah += TimeString & " Changed " & Stuff(3) & "'s Hostname to " & Stuff(8) & vbCrLf
+                                    ' The answer leaves the renamed computer out, as it does any pinging one.
+                                    Stuff(3) = Stuff(8)
                                 End If
                                 ErrMsg = "(Server) Checking-in: " & DumC(f, 0) & " + " & Blah & " | " & Customer & ": "
                                 DumC(f, 1) = Stuff(4)
@@ -236,6 +238,8 @@ AccountFound:
                 End Try
             ElseIf Stuff(0) = "Waaaaazuuuuuuuup!!!" Then
                 ErrMsg = "Waaaaazuuuuuuuup!!! received: "
+                ' A HostChange is answered like a ping: once answered, plain pings go out again.
+                If Strings.Left(MessageBuffer, 11) = "HostChange," Then MessageBuffer = Nothing
                 If WIL <> Stuff(1) Or ResetDate <> Stuff(2) Or Allowance(0) <> Stuff(3) Or Allowance(1) <> Stuff(4) Or TimeLimit(0) <> Stuff(5) Or TimeLimit(1) <> Stuff(6) Then
 
                     ErrMsg = "Changing ISP Details: "

@@ -61,6 +61,7 @@ Partial Public Class Form1
     Public Rday(1), GMA, CompName, ResetDate, Allowance(1), TimeLimit(1), DateToday As String
     Public NetIntDev, LanIP As String
     Public MessageBuffer, Doah, WIL, UpdateNotify As String
+    Dim OldCompName As String
     Public AlertAmount, AlertType, DownMethod, UpMethod, SkinType As String
     Public DownUsed, DownToday, UpUsed, UpToday As Long
     Dim UpdatePort As Integer = 57500
@@ -77,9 +78,9 @@ Partial Public Class Form1
     Public UsersColours(15) As Color
     Public TextColour As Color
     ''' <summary>
-    ''' This is a 2 by 5 by 2 array. Every index starts at 0.
+    ''' Bar segments for this computer and the 15 other clients DumC holds, on 2 bars.
     ''' </summary>
-    Dim GraphData(1, 4, 1) As Long
+    Dim GraphData(1, 15, 1) As Long
     Public DownOff As Long = 42, UpOff As Long = 42
     Public DS As Char = Path.DirectorySeparatorChar
 

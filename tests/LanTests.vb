@@ -8,6 +8,8 @@ Public Class LanTests
     <Fact>
     Public Sub PingsAddRenameAndRefuseClients()
         Dim F = Running()
+        Dim Heard As String = Path.GetTempFileName
+        Dim Listener = ListenOnB(Heard)
         Try
             ' Contact Now broadcasts a ping, showing its state until the send is done.
             CallM(F, "Button4_Click", F.Button4, EventArgs.Empty)
@@ -21,9 +23,12 @@ Public Class LanTests
             Assert.Equal("5000", DumC(0, 1))
             Assert.Equal("host-x", F.HistoryData(1, 0))
             Assert.Contains("(Server) New Client: host-x", F.Doah & Log())
-            ' HostChange keeps the totals with the renamed computer.
+            ' HostChange keeps the totals with the renamed computer, and the answer leaves it out.
+            File.WriteAllText(Heard, "")
             SendFromB("HostChange," & F.VersionNo & "," & GMA & ",host-x,6000,100,300,30,host-y," & Date.Now & ",")
-            Assert.True(WaitFor(Function() DumC(0, 0) = "host-y"))
+            Assert.True(WaitFor(Function() File.ReadAllText(Heard).StartsWith("Waaaaazuuuuuuuup!!!,")))
+            Assert.DoesNotContain(",host-y,", File.ReadAllText(Heard))
+            Assert.Equal("host-y", DumC(0, 0))
             Assert.Equal("6000", DumC(0, 1))
             Assert.Equal("host-y", F.HistoryData(1, 0))
             ' A clock more than 5 minutes out, or an older version, is answered and not added.
@@ -32,17 +37,20 @@ Public Class LanTests
             SendFromB(Ping("Waazuuup!", "0.9.0.0", "host-z", Date.Now))
             Pump(1000)
             Assert.Equal(1, F.DumCs)
-            ' A 16th client is refused.
+            ' With 15 other clients the figures and bars still update; a 16th client is refused.
             For C As Integer = 1 To 14
-                DumC(C, 0) = "c" & C
+                SendFromB(Ping("Waazuuup!", F.VersionNo, "c" & C, Date.Now))
             Next
-            F.DumCs = 15
+            Assert.True(WaitFor(Function() F.DumCs = 15))
+            Tick(F)
+            Assert.DoesNotContain("Calender Error", F.Doah & Log())
             SendFromB(Ping("Waazuuup!", F.VersionNo, "host-w", Date.Now))
             Pump(1000)
             Assert.Equal(15, F.DumCs)
-            Assert.Equal("0", F.HistoryData(2, 0))
+            Assert.DoesNotContain("New Client: host-w", F.Doah & Log())
         Finally
             [Stop](F)
+            Listener.Kill()
         End Try
     End Sub
 

@@ -30,15 +30,26 @@ Public Class MainWindowTests
         Dim Saved As String = File.ReadAllText(Here & "/Settings")
         File.WriteAllText(Here & "/Settings", "old-name" & Saved.Substring(Saved.IndexOf(vbCrLf)))
         File.WriteAllText(Here & "/New", "")
+        Dim Heard As String = Path.GetTempFileName
+        Dim Listener = ListenOnB(Heard)
         AnswerBoxes(DialogResult.No)
-        Dim F = Start()
+        Dim F = Running(Fresh:=False)
         Try
             Assert.StartsWith("This Computer's Hostname has changed.", Boxes(0))
-            Assert.StartsWith("HostChange,", F.MessageBuffer)
             Assert.StartsWith("Update Successfully Completed!", Boxes(1))
             Assert.False(File.Exists(Here & "/New"))
+            ' The first ping with the account loaded renames old-name, with its totals, once.
+            Dim Pings = Function() File.ReadAllLines(Heard).Where(Function(L) Not L.StartsWith("UpSec,")).ToList
+            Dim Sent() As String = Pings().Single.Split(","c)
+            Assert.Equal({"HostChange", F.VersionNo, GMA, "old-name", "1000", "200", "0", "0", F.CompName}, Sent.Take(9))
+            SendFromB("Waaaaazuuuuuuuup!!!,0," & F.ResetDate & ",50,0,00:00,00:00,host-b,0,0,0,0," & Date.Now & ",")
+            Assert.True(WaitFor(Function() F.MessageBuffer Is Nothing))
+            CallM(F, "Button4_Click", F.Button4, EventArgs.Empty)
+            Assert.True(WaitFor(Function() Pings().Count = 2))
+            Assert.StartsWith("Waazuuup!,", Pings()(1))
         Finally
             [Stop](F)
+            Listener.Kill()
         End Try
     End Sub
 

@@ -151,6 +151,11 @@ Public Module Program
         File.Delete(P.EnvironmentVariables("F"))
     End Sub
 
+    ''' <summary>Writes each datagram host b hears on port 54345 to Heard, a line each.</summary>
+    Public Function ListenOnB(Heard As String) As Process
+        Return Process.Start("ip", "netns exec dumb python3 -c ""import socket,sys" & vbLf & "s=socket.socket(socket.AF_INET,socket.SOCK_DGRAM);s.bind(('',54345));f=open(sys.argv[1],'ab',0)" & vbLf & "while 1: f.write(s.recv(65535)+b'\n')"" " & Heard)
+    End Function
+
     ''' <summary>Sends 300KB from host b to this card, then waits a second.</summary>
     Public Sub Traffic()
         Process.Start("ip", "netns exec dumb bash -c ""for i in 1 2 3 4 5; do dd if=/dev/zero bs=60000 count=1 status=none > /dev/udp/10.9.0.11/9; done""").WaitForExit()

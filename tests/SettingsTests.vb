@@ -56,7 +56,10 @@ Public Class SettingsTests
             Dim S = Settings(F)
             S.ComboBox3.Text = "80"
             S.CBdm.SelectedIndex = 1
+            ' An emptied offset is taken as 0, as at load.
+            S.TextBox1.Text = ""
             S.Button2.PerformClick()
+            Assert.StartsWith("0#", File.ReadAllLines(Here & "/Settings")(6))
             Assert.Equal("80", F.Allowance(0))
             Assert.Equal("80", File.ReadAllLines(Here & "/" & GMA)(2))
             Assert.False(S.BS3)

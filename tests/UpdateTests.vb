@@ -24,7 +24,11 @@ Public Class UpdateTests
             AnswerBoxes(DialogResult.No)
             Check(F)
             Assert.False(F.Updating)
-            Assert.Single(Boxes, Function(B) B.StartsWith("There is a new version of DUMbasic Available."))
+            ' After the No, Timer3's next check runs and asks about a later version.
+            File.WriteAllText(Www & "/DUMbasic_Version", "9.0.0.1")
+            CallM(F, "Timer3_Tick", F, EventArgs.Empty)
+            Assert.True(WaitFor(Function() Not F.WebUpdating And Not F.Pinging, 30))
+            Assert.Equal(2, Boxes.Where(Function(B) B.StartsWith("There is a new version of DUMbasic Available.")).Count)
             ' Without the question the newer build is fetched, then the program exits to finish it
             ' (here the Backup copy it starts is the test runner, which stops at once).
             F.VersionNo = "1.0.0.0"
