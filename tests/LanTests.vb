@@ -9,8 +9,9 @@ Public Class LanTests
     Public Sub PingsAddRenameAndRefuseClients()
         Dim F = Running()
         Dim Heard As String = Path.GetTempFileName
-        Dim Listener = ListenOnB(Heard)
+        Dim Listener As Process = Nothing
         Try
+            Listener = ListenOnB(Heard)
             ' Contact Now broadcasts a ping, showing its state until the send is done.
             CallM(F, "Button4_Click", F.Button4, EventArgs.Empty)
             Assert.Equal("Contacting", F.Button4.Text)
@@ -49,8 +50,8 @@ Public Class LanTests
             Assert.Equal(15, F.DumCs)
             Assert.DoesNotContain("New Client: host-w", F.Doah & Log())
         Finally
+            If Listener IsNot Nothing Then StopListening(Listener)
             [Stop](F)
-            Listener.Kill()
         End Try
     End Sub
 

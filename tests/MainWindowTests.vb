@@ -32,9 +32,10 @@ Public Class MainWindowTests
         File.WriteAllText(Here & "/New", "")
         Dim Heard As String = Path.GetTempFileName
         Dim Listener = ListenOnB(Heard)
-        AnswerBoxes(DialogResult.No)
-        Dim F = Running(Fresh:=False)
+        Dim F As DUMbasic.Form1 = Nothing
         Try
+            AnswerBoxes(DialogResult.No)
+            F = Running(Fresh:=False)
             Assert.StartsWith("This Computer's Hostname has changed.", Boxes(0))
             Assert.StartsWith("Update Successfully Completed!", Boxes(1))
             Assert.False(File.Exists(Here & "/New"))
@@ -48,8 +49,8 @@ Public Class MainWindowTests
             Assert.True(WaitFor(Function() Pings().Count = 2))
             Assert.StartsWith("Waazuuup!,", Pings()(1))
         Finally
-            [Stop](F)
-            Listener.Kill()
+            StopListening(Listener)
+            If F IsNot Nothing Then [Stop](F)
         End Try
     End Sub
 

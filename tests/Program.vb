@@ -58,7 +58,9 @@ Public Module Program
 
     ''' <summary>Closes the form the way an update does, so no exit question is asked.</summary>
     Public Sub [Stop](F As DUMbasic.Form1)
-        ' The form's own threads end by invoking on it, so they finish first.
+        ' The form's own threads end by invoking on it, so they finish first. Timer1 is stopped
+        ' first, or a tick could start a RouterMAC thread that invokes on the disposed form.
+        F.Timer1.Enabled = False
         WaitFor(Function() Not F.Pinging And Not F.Replying And Not {F.WebUpdater, F.tRouterMAC, F.UDPpingLAN}.Any(Function(T) T IsNot Nothing AndAlso T.IsAlive), 20)
         Pump(500)
         Try
@@ -151,10 +153,24 @@ Public Module Program
         File.Delete(P.EnvironmentVariables("F"))
     End Sub
 
-    ''' <summary>Writes each datagram host b hears on port 54345 to Heard, a line each.</summary>
+    ''' <summary>
+    ''' Writes each datagram host b hears on port 54345 to Heard, a line each. Returns once the port
+    ''' is bound; the listener ends when StopListening closes its input.
+    ''' </summary>
     Public Function ListenOnB(Heard As String) As Process
-        Return Process.Start("ip", "netns exec dumb python3 -c ""import socket,sys" & vbLf & "s=socket.socket(socket.AF_INET,socket.SOCK_DGRAM);s.bind(('',54345));f=open(sys.argv[1],'ab',0)" & vbLf & "while 1: f.write(s.recv(65535)+b'\n')"" " & Heard)
+        Dim P As New ProcessStartInfo("ip", "netns exec dumb python3 -c ""import socket,sys,select" & vbLf & "s=socket.socket(socket.AF_INET,socket.SOCK_DGRAM);s.bind(('',54345));f=open(sys.argv[1],'ab',0);print(flush=True)" & vbLf & "while sys.stdin not in select.select([s,sys.stdin],[],[])[0]: f.write(s.recv(65535)+b'\n')"" " & Heard)
+        P.UseShellExecute = False
+        P.RedirectStandardInput = True
+        P.RedirectStandardOutput = True
+        Dim Listener As Process = Process.Start(P)
+        If Listener.StandardOutput.ReadLine() Is Nothing Then Throw New Exception("The listener in host b could not bind port 54345.")
+        Return Listener
     End Function
+
+    Public Sub StopListening(Listener As Process)
+        Listener.StandardInput.Close()
+        Listener.WaitForExit(5000)
+    End Sub
 
     ''' <summary>Sends 300KB from host b to this card, then waits a second.</summary>
     Public Sub Traffic()
