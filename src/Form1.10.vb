@@ -33,6 +33,7 @@ Partial Public Class Form1
                 SettingsForm.sTimeLimit(1) = TimeLimit(1)
             End If
         Catch ex As Exception
+            Doah &= TimeString & " CallSettings Error: " & ex.Message & vbNewLine
         End Try
     End Sub
     Public Sub CancelOverRide()

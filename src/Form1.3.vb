@@ -35,9 +35,10 @@ Partial Public Class Form1
         Dim proccount As Integer
 
         Try
+Rescan:
             proccount = 0
-            ' Each match after the first sleeps 500 ms. The warning and exit come only once dumnum
-            ' reaches 7.
+            ' While another copy runs (as during a restart or update), the processes are listed
+            ' again every 500 ms. The warning and exit come once dumnum reaches 7.
             For Each Proc In System.Diagnostics.Process.GetProcesses()
                 If Proc.ProcessName = "DUMbasic" Then
                     proccount = proccount + 1
@@ -50,6 +51,7 @@ Partial Public Class Form1
                         End If
                         System.Threading.Thread.Sleep(500)
                         dumnum += 1
+                        GoTo Rescan
                     End If
 
                 End If
@@ -80,7 +82,7 @@ Partial Public Class Form1
 
                 IO.Directory.Delete(upnew & "TmpUpdate", True)
                 Updated = True
-                File.Create(upnew & "New")
+                File.Create(upnew & "New").Close()
 
                 Do
                     Application.DoEvents()
@@ -150,6 +152,8 @@ Partial Public Class Form1
                 For Each y As Control In Me.Controls
                     If y.Name = del(x) Then
                         Me.Controls.Remove(y)
+                        ' Frees its window handle and those of its child labels.
+                        y.Dispose()
                     End If
                 Next
             Next

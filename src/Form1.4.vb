@@ -344,6 +344,7 @@ Partial Public Class Form1
                 ' Over the allowance, every user is scaled against the combined total. With 880 in
                 ' total, TmpData is 2 per pixel, so a user with 300 gets a width of 150.
                 TmpData /= 440
+                If TmpData < 1 Then TmpData = 1
                 GraphData(0, 0, 0) = 9
                 GraphData(0, 0, 1) = CInt(Math.Ceiling(DownUsed / TmpData))
                 For C As Integer = 1 To DumCs
@@ -437,6 +438,8 @@ Partial Public Class Form1
                     VarB += CLng(DumC(C - 1, 2))
                 Next
                 VarB /= 440
+                ' Under 220 bytes in all the scale rounds to 0, so it is kept at 1 byte per pixel.
+                If VarB < 1 Then VarB = 1
                 GraphData(1, 0, 0) = 9
                 GraphData(1, 0, 1) = CInt(Math.Ceiling(DownToday / VarB))
                 For C As Integer = 1 To DumCs
@@ -494,6 +497,7 @@ Partial Public Class Form1
         Next
         ' The days-used bar takes colour 0, the same colour as this machine's slot.
         Label11.BackColor = UsersColours(0)
+        HistoryForm.ChangeUserColours()
     End Sub
 
 

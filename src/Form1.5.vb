@@ -268,7 +268,7 @@ Partial Public Class Form1
                     UsersColours(0) = Color.FromArgb(127, Color.Red.R, Color.Red.G, Color.Red.B)
                     UsersColours(1) = Color.FromArgb(127, Color.Blue.R, Color.Blue.G, Color.Blue.B)
                     UsersColours(2) = Color.FromArgb(127, Color.Green.R, Color.Green.G, Color.Green.B)
-                    UsersColours(3) = Color.FromArgb(127, Color.SeaShell.R, Color.Green.G, Color.Green.B)
+                    UsersColours(3) = Color.FromArgb(127, Color.SeaShell.R, Color.SeaShell.G, Color.SeaShell.B)
                     UsersColours(4) = Color.FromArgb(127, Color.Sienna.R, Color.Sienna.G, Color.Sienna.B)
                     UsersColours(5) = Color.FromArgb(127, Color.SpringGreen.R, Color.SpringGreen.G, Color.SpringGreen.B)
                     UsersColours(6) = Color.FromArgb(127, Color.Tomato.R, Color.Tomato.G, Color.Tomato.B)
@@ -383,9 +383,8 @@ Partial Public Class Form1
 
                 TempDate = Date.Parse(ResetDate)
                 ResetDate = TempDate.Date
-                ' Rday(0) is the text before the first "/" of the date as formatted in the current
-                ' culture.
-                Rday = Strings.Split(ResetDate, "/", 2)
+                ' Rday(0) is the reset date's day of the month, whatever order the culture writes.
+                Rday(0) = TempDate.Day
 
 
                 SettingsForm.sResetDate = ResetDate

@@ -53,7 +53,8 @@ Partial Public Class Form1
                 Try
 
                     'simply copy the current corrupted file into a corrupted folder (for siper detailed recovery
-                    File.Copy(Application.StartupPath & DS & GMA & "_H-" & DateTime.Now.Year, Application.StartupPath & DS & "Backup" & DS & "Corrupted-" & GMA & "_H-" & DateTime.Now.Year, True)
+                    ' Only on the first pass: on the second the file holds the backup's copy.
+                    If Not RecoveringHistory Then File.Copy(Application.StartupPath & DS & GMA & "_H-" & DateTime.Now.Year, Application.StartupPath & DS & "Backup" & DS & "Corrupted-" & GMA & "_H-" & DateTime.Now.Year, True)
                     'and then copy the contents of the backup to the current file.
                     File.Copy(Application.StartupPath & DS & "Backup" & DS & GMA & "_H-" & DateTime.Now.Year, Application.StartupPath & DS & GMA & "_H-" & DateTime.Now.Year, True)
                     ' The flag allows only one reload from the backup. A second failure falls
@@ -150,16 +151,16 @@ Partial Public Class Form1
                 ' Rday(0) = 15, the 3rd gives the 15th of this month and the 20th gives the 15th
                 ' of the next.
                 If DateTime.Now.Day < Val(Rday(0)) Then
-                    ' Parse reads this day-first string with the current culture's date order. A
+                    ' The day-first string is read as day/month/year whatever the culture. A
                     ' day that doesn't exist in that month throws, and the catch logs it without
                     ' changing ResetDate.
-                    ResetDate = DateTime.Parse(Rday(0) & "/" & DateTime.Now.Month & "/" & DateTime.Now.Year).Date
+                    ResetDate = DateTime.ParseExact(Rday(0) & "/" & DateTime.Now.Month & "/" & DateTime.Now.Year, "d/M/yyyy", Globalization.CultureInfo.InvariantCulture).Date
                 Else
                     If DateTime.Now.Month = 12 Then
-                        ResetDate = DateTime.Parse(Rday(0) & "/" & "01" & "/" & DateTime.Now.Year + 1).Date
+                        ResetDate = DateTime.ParseExact(Rday(0) & "/" & "01" & "/" & DateTime.Now.Year + 1, "d/M/yyyy", Globalization.CultureInfo.InvariantCulture).Date
                     Else
 
-                        ResetDate = DateTime.Parse(Rday(0) & "/" & DateTime.Now.Month + 1 & "/" & DateTime.Now.Year).Date
+                        ResetDate = DateTime.ParseExact(Rday(0) & "/" & DateTime.Now.Month + 1 & "/" & DateTime.Now.Year, "d/M/yyyy", Globalization.CultureInfo.InvariantCulture).Date
                     End If
                 End If
 
@@ -201,7 +202,7 @@ Partial Public Class Form1
         UsersColours(0) = Color.FromArgb(127, Color.Blue.R, Color.Blue.G, Color.Blue.B)
         UsersColours(1) = Color.FromArgb(127, Color.Green.R, Color.Green.G, Color.Green.B)
         UsersColours(2) = Color.FromArgb(127, Color.Orange.R, Color.Orange.G, Color.Orange.B)
-        UsersColours(3) = Color.FromArgb(127, Color.SeaShell.R, Color.Green.G, Color.Green.B)
+        UsersColours(3) = Color.FromArgb(127, Color.SeaShell.R, Color.SeaShell.G, Color.SeaShell.B)
         UsersColours(4) = Color.FromArgb(127, Color.Sienna.R, Color.Sienna.G, Color.Sienna.B)
         UsersColours(5) = Color.FromArgb(127, Color.SpringGreen.R, Color.SpringGreen.G, Color.SpringGreen.B)
         UsersColours(6) = Color.FromArgb(127, Color.Tomato.R, Color.Tomato.G, Color.Tomato.B)
@@ -264,13 +265,13 @@ Partial Public Class Form1
         'Find the next reset day from today.
         If DateTime.Now.Day < Val(Rday(0)) Then
             'the reset day is still ahead this month
-            ResetDate = DateTime.Parse(Rday(0) & "/" & DateTime.Now.Month & "/" & DateTime.Now.Year).Date
+            ResetDate = DateTime.ParseExact(Rday(0) & "/" & DateTime.Now.Month & "/" & DateTime.Now.Year, "d/M/yyyy", Globalization.CultureInfo.InvariantCulture).Date
         Else
             If DateTime.Now.Month = 12 Then
-                ResetDate = DateTime.Parse(Rday(0) & "/" & "01" & "/" & DateTime.Now.Year + 1).Date
+                ResetDate = DateTime.ParseExact(Rday(0) & "/" & "01" & "/" & DateTime.Now.Year + 1, "d/M/yyyy", Globalization.CultureInfo.InvariantCulture).Date
             Else
 
-                ResetDate = DateTime.Parse(Rday(0) & "/" & DateTime.Now.Month + 1 & "/" & DateTime.Now.Year).Date
+                ResetDate = DateTime.ParseExact(Rday(0) & "/" & DateTime.Now.Month + 1 & "/" & DateTime.Now.Year, "d/M/yyyy", Globalization.CultureInfo.InvariantCulture).Date
             End If
         End If
         ' Cleared so that the first account file has an empty line in MessageBuffer's place.

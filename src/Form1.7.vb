@@ -37,8 +37,9 @@ Partial Public Class Form1
         ' This loop runs once, unless the first attempt fails while First is set. Then it retries
         ' once more without the ReceiveAll call.
         Do Until False = True
+            Dim Socket As Socket = Nothing
             Try
-                Dim Socket As New Socket(AddressFamily.InterNetwork, SocketType.Raw, ProtocolType.IP)
+                Socket = New Socket(AddressFamily.InterNetwork, SocketType.Raw, ProtocolType.IP)
                 m &= "Raw Socket Created." & vbCrLf
                 Socket.ReceiveBufferSize = 65536 'arbitary amount - I`m lucky to capture 64k traffic at once!
                 Socket.Bind(New IPEndPoint(Me.MyIp, 0))
@@ -55,6 +56,8 @@ Partial Public Class Form1
                 Socket.BeginReceive(ByteBuffer, 0, ByteBuffer.Length, SocketFlags.None, New AsyncCallback(AddressOf EndRecieve), Socket)
                 m &= "Raw Socket now Listening for Traffic...." & vbCrLf
             Catch Ex As Exception
+                ' The failed socket is closed, so a retry does not leave it open.
+                If Socket IsNot Nothing Then Socket.Close()
                 ' A second failure falls back to the simple method for both directions, so capture
                 ' is not attempted again with these settings.
                 If First = True Then
@@ -87,13 +90,14 @@ Partial Public Class Form1
         Dim Bytes As Long
         Try
             Socket = CType(Ar.AsyncState, Socket)
-            ' If EndReceive throws, Bytes stays 0 and the previous buffer contents are still
-            ' parsed below.
+            ' If EndReceive throws, Bytes stays 0 and the buffer is cleared, so no address below
+            ' matches and nothing is counted.
             Bytes = Socket.EndReceive(Ar)
 
         Catch ex As Exception
             Doah = Doah &
         TimeString & " EndReceive take over socket from BeginReceive: " & ex.Message & vbCrLf
+            Array.Clear(ByteBuffer, 0, ByteBuffer.Length)
         End Try
         Try
             ' Offsets 12 and 16 are the source and destination addresses in the IPv4 header.
@@ -360,7 +364,8 @@ Partial Public Class Form1
             ' Nothing concatenates as an empty string, so the first line needs no special case.
             AllAll = AllAll & CStr(ListBox1.Items(LiCo)) & vbCrLf
         Next
-        Clipboard.SetText(AllAll)
+        ' An empty list leaves the clipboard empty: SetText refuses an empty text.
+        If AllAll <> Nothing Then Clipboard.SetText(AllAll)
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         WindowState = FormWindowState.Minimized
@@ -405,21 +410,21 @@ Partial Public Class Form1
                 Dim tmpFromPoint As Point
                 tmpFromPoint.X = MousePosition.X - FrmPozi(0)
                 tmpFromPoint.Y = MousePosition.Y - FrmPozi(1)
-                ' After clamping at an edge, the offset is taken again from the current location,
+                ' After clamping at an edge, the offset is taken again from the clamped location,
                 ' so the drag continues from that edge.
                 If (tmpFromPoint.X + Width) > (Screen.PrimaryScreen.WorkingArea.Right) Then
                     tmpFromPoint.X = Screen.PrimaryScreen.WorkingArea.Right - Width
-                    FrmPozi(0) = MousePosition.X - Location.X
+                    FrmPozi(0) = MousePosition.X - tmpFromPoint.X
                 ElseIf tmpFromPoint.X < 0 Then
                     tmpFromPoint.X = 0
-                    FrmPozi(0) = MousePosition.X - Location.X
+                    FrmPozi(0) = MousePosition.X - tmpFromPoint.X
                 End If
                 If (tmpFromPoint.Y + Height) > (Screen.PrimaryScreen.WorkingArea.Bottom) Then
                     tmpFromPoint.y = Screen.PrimaryScreen.WorkingArea.Bottom - Height
-                    FrmPozi(1) = MousePosition.Y - Location.Y
+                    FrmPozi(1) = MousePosition.Y - tmpFromPoint.Y
                 ElseIf tmpFromPoint.Y < 0 Then
                     tmpFromPoint.Y = 0
-                    FrmPozi(1) = MousePosition.Y - Location.Y
+                    FrmPozi(1) = MousePosition.Y - tmpFromPoint.Y
                 End If
                 Location() = tmpFromPoint
             End If
@@ -496,6 +501,7 @@ Partial Public Class Form1
             p = Process.Start(pInfo)
             arp = p.StandardOutput.ReadToEnd
             p.WaitForExit()
+            p.Dispose()
             ' Exact text arp prints when it has no entry for the address.
             If arp = "No ARP Entries Found" & vbCrLf Then
                 Router = False
@@ -504,8 +510,9 @@ Partial Public Class Form1
 
             Dim parsed() As String = Split(arp, System.Environment.NewLine)
             For Each s As String In parsed
-                ' The first output line containing the gateway address is taken as its entry.
-                If s.Contains(GIP) Then
+                ' The first output line holding the gateway address as a whole address is taken as
+                ' its entry, so a header naming a longer local address (.10 for gateway .1) is not.
+                If System.Text.RegularExpressions.Regex.IsMatch(s, "\b" & System.Text.RegularExpressions.Regex.Escape(GIP) & "\b") Then
                     ARPline = s
                     GoTo NextBit
                 End If

@@ -147,7 +147,7 @@ Partial Public Class Form1
                         UDPbr.Client.Close() 'If a startup error then close the socket
                         UDPbr = Nothing
                     Catch ex2 As Exception
-                        Doah += TimeString() + " UDP_BeginReceive Error2" + ex.Message + vbNewLine
+                        Doah += TimeString() + " UDP_BeginReceive Error2" + ex2.Message + vbNewLine
                     End Try
                     Doah += TimeString() + " UDP_BeginReceive Socket now closed. Please make sure no other applications use UDP Port 60000." + vbNewLine
                     If Connected = True Then

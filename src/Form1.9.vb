@@ -223,7 +223,7 @@ AccountFound:
                     "Limit End Time was " & TimeLimit(1) & ", Now " & Stuff(9) & vbCrLf
                     WIL = Stuff(4)
                     ResetDate = CStr(StuffDate.Date)
-                    Rday = Split(ResetDate, "/", 2)
+                    Rday(0) = CStr(StuffDate.Day)
                     Allowance(0) = Stuff(6)
                     Allowance(1) = Stuff(7)
                     TimeLimit(0) = Stuff(8)
@@ -247,7 +247,7 @@ AccountFound:
                         StuffDate = Date.Parse(Stuff(2))
                         WIL = Stuff(1)
                         ResetDate = CStr(StuffDate.Date)
-                        Rday = Split(ResetDate, "/", 2)
+                        Rday(0) = CStr(StuffDate.Day)
                         Allowance(0) = Stuff(3)
                         Allowance(1) = Stuff(4)
                         TimeLimit(0) = Stuff(5)

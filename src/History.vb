@@ -161,7 +161,7 @@ Public Class History
             ' Bars are containers named Blanker_<n>, with n starting at 1. They hold segment
             ' labels named Label_<user>_<n>, whose name parts are parsed here.
             If SplitNames(0) = "Blanker" Then
-                If TmpInt <= 11 Then
+                If CInt(SplitNames(1)) <= 12 Then
                     TmpNum = CInt(SplitNames(1)) - 1
                     ' Month bars are 48 px wide on a 59 px pitch, so month 12 starts at x = 656.
                     ' Every bar's bottom edge sits at y = 30 + 308 = 338, inside the 340 px client
@@ -276,12 +276,15 @@ Public Class History
 
     Public Sub ChangeUserColours()
         Dim SplitName() As String
-        For Each TmpControl As Control In Me.Controls
-            SplitName = New String(0 To 2) {}
-            SplitName = Split(TmpControl.Name, "_")
-            If SplitName(0) = "Label" Then
-                TmpControl.BackColor = hF1.UsersColours(CInt(SplitName(1)))
-            End If
+        ' The segment labels sit inside the Blanker bars.
+        For Each TmpBar As Control In Me.Controls
+            For Each TmpControl As Control In TmpBar.Controls
+                SplitName = New String(0 To 2) {}
+                SplitName = Split(TmpControl.Name, "_")
+                If SplitName(0) = "Label" Then
+                    TmpControl.BackColor = hF1.UsersColours(CInt(SplitName(1)))
+                End If
+            Next
         Next
     End Sub
 
@@ -310,7 +313,9 @@ Public Class History
                 ' February: 32 - 1 + 5 = 36.
                 TmpDayStat += CLng(hF1.HistoryData(x, TheDate.DayOfYear - 1 + CInt(SplitNames(2))))
             Next
-            If SplitNames(2).EndsWith("1") = True Then
+            If SplitNames(2).Length = 2 And SplitNames(2).StartsWith("1") Then
+                Ending = "th"
+            ElseIf SplitNames(2).EndsWith("1") = True Then
                 Ending = "st"
             ElseIf SplitNames(2).EndsWith("2") = True Then
                 Ending = "nd"
@@ -464,21 +469,21 @@ Public Class History
                 Aha.X = Cursor.Position.X - FrmPozi(0)
                 Aha.Y = Cursor.Position.Y - FrmPozi(1)
                 ' Keeps the window inside the primary screen's working area. Resetting the grab
-                ' offset when clamped makes the window follow again as soon as the cursor turns
-                ' back.
+                ' offset from the clamped location makes the window follow again as soon as the
+                ' cursor turns back.
                 If Aha.X + Me.Width > Screen.PrimaryScreen.WorkingArea.Right Then
                     Aha.X = Screen.PrimaryScreen.WorkingArea.Right - Me.Width
-                    FrmPozi(0) = Cursor.Position.X - Me.Location.X
+                    FrmPozi(0) = Cursor.Position.X - Aha.X
                 ElseIf Aha.X < 0 Then
                     Aha.X = 0
-                    FrmPozi(0) = Cursor.Position.X - Me.Location.X
+                    FrmPozi(0) = Cursor.Position.X - Aha.X
                 End If
                 If Aha.Y + Me.Height > Screen.PrimaryScreen.WorkingArea.Bottom Then
                     Aha.Y = Screen.PrimaryScreen.WorkingArea.Bottom - Me.Height
-                    FrmPozi(1) = Cursor.Position.Y - Me.Location.Y
+                    FrmPozi(1) = Cursor.Position.Y - Aha.Y
                 ElseIf Aha.Y < 0 Then
                     Aha.Y = 0
-                    FrmPozi(1) = Cursor.Position.Y - Me.Location.Y
+                    FrmPozi(1) = Cursor.Position.Y - Aha.Y
                 End If
                 Me.Location = Aha
             End If

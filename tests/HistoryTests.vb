@@ -27,6 +27,10 @@ Public Class HistoryTests
             Dim Bars = H.Controls.Cast(Of Control).Where(Function(C) C.Name.StartsWith("Blanker_")).ToList
             Assert.Equal(31, Bars.Count)
             Assert.Equal(3, Bars(0).Controls.Count)
+            ' A new bar colour, as the Settings window's Bar Colour gives it, recolours the segments.
+            F.UsersColours(1) = System.Drawing.Color.FromArgb(127, System.Drawing.Color.Red)
+            F.ChangeUserColours()
+            Assert.Equal(F.UsersColours(1), Bars(0).Controls("Label_1_1").BackColor)
             H.Button4.PerformClick()
             Assert.Equal("History: Year OverView for " & Year, H.L_Title.Text)
             ' A month's bar opens that month.

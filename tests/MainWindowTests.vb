@@ -203,6 +203,10 @@ Public Class MainWindowTests
         Dim F = Running(Account)
         Try
             F.Timer1.Enabled = False
+            ' An empty list copies nothing.
+            F.ListBox1.Items.Clear()
+            F.CopyAllToolStripMenuItem.PerformClick()
+            Assert.False(Clipboard.ContainsText)
             Tick(F)
             Dim Items = F.ListBox1.Items.Cast(Of String).ToList
             Assert.Contains("host-x: 4.88KB  (100B Today)", Items)

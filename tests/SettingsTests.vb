@@ -4,11 +4,22 @@ Public Class SettingsTests
     <Fact>
     Public Sub FirstRunSetupWritesSettingsAndAccountFiles()
         Clean()
+        ' arp as Windows prints it, with a header naming this card's address, which the gateway's
+        ' address 10.9.0.1 begins.
+        Dim Bin As String = Directory.CreateDirectory(Path.GetTempFileName & ".d").FullName
+        File.WriteAllText(Bin & "/arp", "#!/bin/sh" & vbLf & "printf 'Interface: 10.9.0.11 --- 0x2\n  Internet Address      Physical Address      Type\n  %s              " & GMA & "     dynamic\n' ""$2""" & vbLf)
+        Process.Start("chmod", "+x " & Bin & "/arp").WaitForExit()
+        Dim OldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", Bin & ":" & OldPath)
+        ' A culture that puts the month first.
+        Dim OldCulture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Dim F = Start()
         Try
             Dim S = Settings(F)
             Assert.True(WaitFor(Function() S.Visible, 5))
             S.ComboBox3.Text = "40"
+            S.ComboBox2.Text = "20"
             S.Button8.PerformClick()
             Assert.True(S.BS3)
             ' RouterMAC finds the gateway's MAC, the LAN ping goes unanswered, Finish is offered.
@@ -20,11 +31,18 @@ Public Class SettingsTests
             Assert.Equal("lan0", File.ReadAllLines(Here & "/Settings")(1))
             Dim Account() As String = File.ReadAllLines(Here & "/" & GMA)
             Assert.Equal("40", Account(2))
-            ' The reset day 1 falls next month.
-            Assert.Equal(Date.Today.AddDays(1 - Date.Today.Day).AddMonths(1), Date.Parse(Account(1)))
+            ' The reset day 20 falls this month while it is still ahead, else next month.
+            Dim Reset As Date = Date.Today.AddDays(20 - Date.Today.Day)
+            Assert.Equal(If(Date.Today.Day < 20, Reset, Reset.AddMonths(1)), Date.Parse(Account(1)))
             Assert.True(File.Exists(Here & "/" & GMA & "_H-" & Date.Today.Year))
+            ' The next start takes the reset day from the saved date.
+            [Stop](F)
+            F = Running(Fresh:=False)
+            Assert.Equal("20", F.Rday(0))
         Finally
             [Stop](F)
+            Threading.Thread.CurrentThread.CurrentCulture = OldCulture
+            Environment.SetEnvironmentVariable("PATH", OldPath)
         End Try
     End Sub
 
