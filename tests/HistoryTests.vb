@@ -1,4 +1,4 @@
-''' <summary>Issue: the History window.</summary>
+''' <summary>The History window.</summary>
 Public Class HistoryTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Issue: LAN sharing. Datagrams from host b reach the form's own receive path.</summary>
+''' <summary>LAN sharing. Datagrams from host b reach the form's own receive path.</summary>
 Public Class LanTests
 
     Function Ping(Kind As String, Version As String, Name As String, Stamp As Date) As String

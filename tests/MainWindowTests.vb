@@ -1,4 +1,4 @@
-''' <summary>Issue: the main window's jobs, through Form1 as the program runs it.</summary>
+''' <summary>The main window, through Form1 as the program runs it.</summary>
 Public Class MainWindowTests
 
     ReadOnly Client As String = "host-x,5000,100,300,30," & Date.Now.AddMinutes(-1)

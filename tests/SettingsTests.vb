@@ -1,4 +1,4 @@
-''' <summary>Issue: the Settings window.</summary>
+''' <summary>The Settings window.</summary>
 Public Class SettingsTests
 
     <Fact>

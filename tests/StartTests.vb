@@ -1,4 +1,4 @@
-''' <summary>Issue: build and start.</summary>
+''' <summary>Build and start.</summary>
 Public Class StartTests
 
     <Fact>

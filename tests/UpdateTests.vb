@@ -1,4 +1,4 @@
-''' <summary>Issue: the update check against the update server stand-in.</summary>
+''' <summary>The update check against the update server stand-in.</summary>
 Public Class UpdateTests
 
     ''' <summary>Runs the check on a thread of its own, as Timer3 and the start do.</summary>
