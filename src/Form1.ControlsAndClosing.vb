@@ -61,7 +61,7 @@ Partial Public Class Form1
     'Form1 dat handles Form Close Heads Off
     'In Oder to either properly ShutDown DUMbasic of Exits the program.
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim OVMD As MsgBoxResult
+        Dim ExitAnswer As MsgBoxResult
         ' Branch order sets priority: an update or restart flag wins even during Windows shutdown,
         ' and only an unflagged close reaches the exit prompt or the hide path.
         If Updating Then
@@ -81,8 +81,8 @@ Partial Public Class Form1
             FileSave()
             Process.Start(Application.StartupPath & DS & "DUMbasic.exe") 'Restart ... 
         ElseIf ExitAllow Or e.CloseReason = CloseReason.TaskManagerClosing Then 'Only using this to prevent code Mistakes from Actually closing the Program
-            OVMD = MsgBox("Exiting DUMbasic may result in inaccurate totals for this month." & vbCrLf & "It is recommended to let DUMbasic continue to run." & vbCrLf & "If there is a Problem with DUMbasic, please let Lorlenor know about it." & vbCrLf & "Do You wish you exit the program anyway?", MsgBoxStyle.YesNo, "Confirm Exit And lose Accuracy?")
-            If OVMD = MsgBoxResult.Yes Then
+            ExitAnswer = MsgBox("Exiting DUMbasic may result in inaccurate totals for this month." & vbCrLf & "It is recommended to let DUMbasic continue to run." & vbCrLf & "If there is a Problem with DUMbasic, please let Lorlenor know about it." & vbCrLf & "Do You wish you exit the program anyway?", MsgBoxStyle.YesNo, "Confirm Exit And lose Accuracy?")
+            If ExitAnswer = MsgBoxResult.Yes Then
                 NotifyIcon1.Visible = False
                 FileSave()
             Else

@@ -30,7 +30,7 @@ Partial Public Class Form1
         Ldl2.Top -= Label11.Top
         Ldl2.Left -= Label11.Left
         Label11.Width = 0
-        Dim dumnum As Integer
+        Dim Waits As Integer
         Dim Proc As Process
         Dim proccount As Integer
 
@@ -38,19 +38,19 @@ Partial Public Class Form1
 Rescan:
             proccount = 0
             ' While another copy runs (as during a restart or update), the processes are listed
-            ' again every 500 ms. The warning and exit come once dumnum reaches 7.
+            ' again every 500 ms. The warning and exit come once Waits reaches 7.
             For Each Proc In System.Diagnostics.Process.GetProcesses()
                 If Proc.ProcessName = "DUMbasic" Then
                     proccount = proccount + 1
                     If proccount > 1 Then
-                        If dumnum = 7 Then
+                        If Waits = 7 Then
                             MsgBox("DUMbasic is Already running. Please click the Green arrow by the clock to show it.", MsgBoxStyle.Exclamation, "Dumbasic Error")
                             Updated = True
                             System.Windows.Forms.Application.Exit()
                             Exit Sub
                         End If
                         System.Threading.Thread.Sleep(500)
-                        dumnum += 1
+                        Waits += 1
                         GoTo Rescan
                     End If
 
@@ -285,27 +285,26 @@ Rescan:
     Private Sub PLabel_Move(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     End Sub
     Private Sub PLabel_Inside(ByVal SenderName() As String)
-        Dim Stuff As String
-        Dim Tooltip As Long
+        Dim TipText As String
 
         ' Names split on "_" as kind, row and index. A PLabel ending in _0, or any TTLabel, shows
         ' column 1 or DownUsed. Everything else shows column 2 or DownToday. Row 0 is this
         ' computer and row n reads DumC(n-1).
         If (SenderName(0) = "PLabel" And SenderName(2) = "0") Or SenderName(0) = "TTLabel" Then
             If SenderName(1) = "0" Then
-                Stuff = CompName & ": " & StatStuff(DownUsed)
+                TipText = CompName & ": " & StatStuff(DownUsed)
             Else
-                Stuff = DumC(SenderName(1) - 1, 0) & ": " & StatStuff(DumC(SenderName(1) - 1, 1))
+                TipText = DumC(SenderName(1) - 1, 0) & ": " & StatStuff(DumC(SenderName(1) - 1, 1))
             End If
         Else
             If SenderName(1) = "0" Then
-                Stuff = CompName & ": " & StatStuff(DownToday)
+                TipText = CompName & ": " & StatStuff(DownToday)
             Else
-                Stuff = DumC(SenderName(1) - 1, 0) & ": " & StatStuff(DumC(SenderName(1) - 1, 2))
+                TipText = DumC(SenderName(1) - 1, 0) & ": " & StatStuff(DumC(SenderName(1) - 1, 2))
             End If
         End If
 
-        Label_ToolTip.Text = Stuff
+        Label_ToolTip.Text = TipText
         MoveLabel_ToolTip()
         Label_ToolTip.Visible = True
     End Sub
@@ -402,9 +401,9 @@ Rescan:
 
     Public Sub Check_Connectivity()
         Try
-            Dim interfcount As NetworkInterface() = NetworkInterface.GetAllNetworkInterfaces()
+            Dim Interfaces As NetworkInterface() = NetworkInterface.GetAllNetworkInterfaces()
 
-            If Connected = True And interfcount.Length > 0 Then
+            If Connected = True And Interfaces.Length > 0 Then
                 For Each interfacer As NetworkInterface In NetworkInterface.GetAllNetworkInterfaces()
 
                     If interfacer.Name = NetIntDev Then
@@ -436,8 +435,8 @@ Rescan:
             UDPbr = Nothing
 
             SettingsForm.CBnic.Items.Clear()
-            If interfcount.Length > 0 Then
-                For Each i As NetworkInterface In interfcount
+            If Interfaces.Length > 0 Then
+                For Each i As NetworkInterface In Interfaces
                     ' Only non-loopback cards that hold at least one unicast address are offered.
                     If i.NetworkInterfaceType <> Net.NetworkInformation.NetworkInterfaceType.Loopback And i.GetIPProperties.UnicastAddresses.Count > 0 Then
                         SettingsForm.CBnic.Items.Add(i.Name)
