@@ -16,7 +16,6 @@ Partial Public Class Form1
     'the code is ugly because there's so many conditions
     'for each statistic, but it does work, mostly ;) -EDIT: I've spent time cleaning this up, but it's really hard...
     Private Sub UpdateAmounts()
-        Dim errChecker As Integer = 0
         Dim errdoingwhat As String = "Doing LAN check-in duration: "
         Try
             'make sure there's a network to calculate
@@ -24,13 +23,12 @@ Partial Public Class Form1
             Ticker -= 1
             ' Ticker counts down one per call. For example, 65 gives 1 minute 5 seconds, which the
             ' next lines show as "1:05".
-            Dim a As New TimeSpan(0, 0, Ticker)
-            errChecker = 1
+            Dim Countdown As New TimeSpan(0, 0, Ticker)
             If Timer3.Enabled = True Then
-                If a.Seconds < 10 Then
-                    Label10.Text = "LAN Broadcast in " & a.Minutes & ":0" & a.Seconds
+                If Countdown.Seconds < 10 Then
+                    Label10.Text = "LAN Broadcast in " & Countdown.Minutes & ":0" & Countdown.Seconds
                 Else
-                    Label10.Text = "LAN Broadcast in " & a.Minutes & ":" & a.Seconds
+                    Label10.Text = "LAN Broadcast in " & Countdown.Minutes & ":" & Countdown.Seconds
                 End If
             End If
             ' The connectivity check waits while the NIC or IP combo box in Settings has focus,
@@ -42,10 +40,8 @@ Partial Public Class Form1
                 ' Until Router is true, a RouterMAC thread is started and the tick returns before
                 ' anything is counted or displayed.
                 If Router = False Then
-                    If Not Router Then
-                        tRouterMAC = New Thread(AddressOf RouterMAC)
-                        tRouterMAC.Start()
-                    End If
+                    tRouterMAC = New Thread(AddressOf RouterMAC)
+                    tRouterMAC.Start()
                     Return
                 Else
 
@@ -119,8 +115,8 @@ Partial Public Class Form1
                     'And now this Seconds Up/Down amounts so that
                     'downloading/uploading can be paused for your part
                     'during certain time limit periods
-                    Dim local_linkUp As Long
-                    Dim local_linkDown As Long
+                    Dim LanDownSec As Long
+                    Dim LanUpSec As Long
 
                     'speaking of LimitWindow, here's where it's calculated
                     'if the current time is not within the time-based limit
@@ -155,8 +151,8 @@ Partial Public Class Form1
                     '================================Down/Up Limites==========================================
 
                     ' Only a second inside the time window counts in the rates and the alerts below.
-                    local_linkUp = Dsec
-                    local_linkDown = Usec
+                    LanDownSec = Dsec
+                    LanUpSec = Usec
                     errdoingwhat = "Adding this second's RAW Down/Up amounts: "
                     ' The session totals live as text in TextBox1 and TextBox2. If that text is
                     ' not a number, Long.Parse throws and the tick is logged as an error.
@@ -164,7 +160,6 @@ Partial Public Class Form1
                     TextBox2.Text = Long.Parse(TextBox2.Text) + Usec
                     If Dsec <> 0 Then Lts.Text = "Session: " & StatStuff(Long.Parse(TextBox1.Text))
 
-                    errdoingwhat = "Checking if there are Limits for Down and Up: "
                     errdoingwhat = "Adding this second's Down/Up amounts: "
 
                     'you want a personal limit for download
@@ -202,14 +197,14 @@ Partial Public Class Form1
                             AllTotal(1) += CLng(DumC(C, 2))
                             AllTotal(2) += CLng(DumC(C, 3))
                             AllTotal(3) += CLng(DumC(C, 4))
-                            local_linkUp += CLng(DumC(C, 7))
-                            local_linkDown += CLng(DumC(C, 8))
+                            LanDownSec += CLng(DumC(C, 7))
+                            LanUpSec += CLng(DumC(C, 8))
                         Next
                     End If
                     'these are supposed to show the Up/Down amounts
                     'only during the times when the Up/Down is allowed
-                    Label12.Text = StatStuff(local_linkUp) & "/s"
-                    Label13.Text = StatStuff(local_linkDown) & "/s"
+                    Label12.Text = StatStuff(LanDownSec) & "/s"
+                    Label13.Text = StatStuff(LanUpSec) & "/s"
                     'at the Up/Down amounts to the Total up/down
                     'amounts to find out how close you are to any WIL for them
 
@@ -222,7 +217,7 @@ Partial Public Class Form1
                         ' total is now over it, and the total minus this tick's rate is still
                         ' under it. Later ticks fail the second test, so the box is not shown
                         ' again every second.
-                        If AllTotal(0) > (CLng(Allowance(0)) * GB) And AllTotal(0) - local_linkUp < (CLng(Allowance(0)) * GB) Then
+                        If AllTotal(0) > (CLng(Allowance(0)) * GB) And AllTotal(0) - LanDownSec < (CLng(Allowance(0)) * GB) Then
                             Me.Visible = True
                             Me.Show()
                             Me.Focus()
@@ -232,7 +227,7 @@ Partial Public Class Form1
                             ' The division by 100 is floating point, so an AlertAmount of 80 gives
                             ' 0.8 times the allowance and the result is rounded to a whole Long.
                             Dim BAlertAmount As Long = ((CLng(Allowance(0)) * GB) * (CLng(AlertAmount) / 100))
-                            If AllTotal(0) >= BAlertAmount And AllTotal(0) - local_linkUp <= BAlertAmount Then
+                            If AllTotal(0) >= BAlertAmount And AllTotal(0) - LanDownSec <= BAlertAmount Then
                                 Me.Visible = True
                                 Me.Show()
                                 Me.Focus()
@@ -241,14 +236,14 @@ Partial Public Class Form1
                         ElseIf CInt(AlertType) = 1 Then
                             ' AlertType 1 treats AlertAmount as a count multiplied by GB, and
                             ' AlertType 2 as a count multiplied by MB.
-                            If AllTotal(0) >= CLng(AlertAmount) * GB And AllTotal(0) - local_linkUp <= CLng(AlertAmount) * GB Then
+                            If AllTotal(0) >= CLng(AlertAmount) * GB And AllTotal(0) - LanDownSec <= CLng(AlertAmount) * GB Then
                                 Me.Visible = True
                                 Me.Show()
                                 Me.Focus()
                                 MsgBox(AlertAmount & "GB of your " & Allowance(0) & "GB Download limit has been reached.", MsgBoxStyle.Exclamation, "Limit Reached")
                             End If
                         ElseIf CInt(AlertType) = 2 Then
-                            If AllTotal(0) >= CLng(AlertAmount) * MB And AllTotal(0) - local_linkUp <= CLng(AlertAmount) * MB Then
+                            If AllTotal(0) >= CLng(AlertAmount) * MB And AllTotal(0) - LanDownSec <= CLng(AlertAmount) * MB Then
                                 Me.Visible = True
                                 Me.Show()
                                 Me.Focus()
@@ -258,7 +253,7 @@ Partial Public Class Form1
                     End If
                     If CLng(Allowance(1)) > 0 Then 'i need to check if allowance is set first
                         errdoingwhat = "Checking if the Upload Alert amount has been reached: "
-                        If AllTotal(2) > (CLng(Allowance(1)) * GB) And AllTotal(2) - local_linkDown < (CLng(Allowance(1)) * GB) Then
+                        If AllTotal(2) > (CLng(Allowance(1)) * GB) And AllTotal(2) - LanUpSec < (CLng(Allowance(1)) * GB) Then
                             Me.Visible = True
                             Me.Show()
                             Me.Focus()
@@ -266,21 +261,21 @@ Partial Public Class Form1
                         End If
                         If CInt(AlertType) = 0 Then
                             Dim BAlertAmount As Long = ((CLng(Allowance(1)) * GB) * (CLng(AlertAmount) / 100))
-                            If AllTotal(2) >= BAlertAmount And AllTotal(2) - local_linkDown <= BAlertAmount Then
+                            If AllTotal(2) >= BAlertAmount And AllTotal(2) - LanUpSec <= BAlertAmount Then
                                 Me.Visible = True
                                 Me.Show()
                                 Me.Focus()
                                 MsgBox(AlertAmount & "% of your " & Allowance(1) & "GB Upload limit has been reached.", MsgBoxStyle.Exclamation, "Limit Reached")
                             End If
                         ElseIf CInt(AlertType) = 1 Then
-                            If AllTotal(2) >= CLng(AlertAmount) * GB And AllTotal(2) - local_linkDown <= CLng(AlertAmount) * GB Then
+                            If AllTotal(2) >= CLng(AlertAmount) * GB And AllTotal(2) - LanUpSec <= CLng(AlertAmount) * GB Then
                                 Me.Visible = True
                                 Me.Show()
                                 Me.Focus()
                                 MsgBox(AlertAmount & "GB of your " & Allowance(1) & "GB Upload limit has been reached.", MsgBoxStyle.Exclamation, "Limit Reached")
                             End If
                         ElseIf CInt(AlertType) = 2 Then
-                            If AllTotal(2) >= CLng(AlertAmount) * MB And AllTotal(2) - local_linkDown <= CLng(AlertAmount) * MB Then
+                            If AllTotal(2) >= CLng(AlertAmount) * MB And AllTotal(2) - LanUpSec <= CLng(AlertAmount) * MB Then
                                 Me.Visible = True
                                 Me.Show()
                                 Me.Focus()
@@ -290,12 +285,10 @@ Partial Public Class Form1
                     End If
 
                     'Download Stats
-                    Dim MasterAmount As Long = AllTotal(1)
-                    Ltt1.Text = StatStuff(MasterAmount)
+                    Ltt1.Text = StatStuff(AllTotal(1))
                     Ltt1.SendToBack()
 
-                    MasterAmount = AllTotal(0)
-                    Ltu1.Text = StatStuff(MasterAmount)
+                    Ltu1.Text = StatStuff(AllTotal(0))
                     Ltu1.SendToBack()
                 End If
             End If
@@ -320,16 +313,10 @@ Partial Public Class Form1
         ' Nothing is drawn until the allowance has been loaded.
         If Allowance(0) = Nothing Then Exit Sub
         Dim MonthDays As Integer 'days in the month of the current period
-        Dim mdee As Long 'used for temp variables
-        Dim temabedf As Long 'used for temp variables
-        Dim VarB As Long 'used for temp variables
-        Dim EverDave As Long 'used for temp variables
+        Dim LeftPerDay As Long
+        Dim DailyAllowance As Long
+        Dim TodayScale As Long
         Try
-            'don't work out the daily allowance if downtoday is not working well, i.e. just resetted or just about to reset. Same needs for limit.current
-            'I'll can remove this 0 stuff pointless cause you only have the 0 if you haven't set allowance and we only do this if you have added allowance
-            If DownToday = 0 Then
-            End If
-
             'limits greater or equall to allowance, not just greater, I typed greater because I was thinking tomorrow is when it resets, not more than resets LMAO
             'if they've downloaded over their allowance, or their downloaded their allowane for their period of days
             '***************************** Normal ONLY Week client limits ****************************************
@@ -410,9 +397,7 @@ Partial Public Class Form1
             End If
 
             'how many days left
-            Dim Today3 As Date = Date.Now.Date
-            Dim Time5 As Date = Date.Parse(ResetDate).Date
-            Dim TimeLeft As TimeSpan = Time5.Subtract(Today3)
+            Dim TimeLeft As TimeSpan = Date.Parse(ResetDate).Date.Subtract(Date.Now.Date)
             ' Both dates have no time part, so TotalDays is whole. The labels show ToGo before it
             ' is clamped to at least 1, so they can read 0 or less while the divisions below never
             ' divide by zero.
@@ -428,23 +413,22 @@ Partial Public Class Form1
                 Ladu1.Text = StatStuff(AllTotal(0) / Used)
             End If
             Ladu1.SendToBack()
-            ' temabedf is the remaining allowance spread over the days left. For example, 30 left
+            ' DailyAllowance is the remaining allowance spread over the days left. For example, 30 left
             ' over 10 days gives 10 days of 3 each, so 3 per day.
-            temabedf = Math.Round(((CLng(Allowance(0)) * GB) - AllTotal(0)) / ToGo, 0)
+            DailyAllowance = Math.Round(((CLng(Allowance(0)) * GB) - AllTotal(0)) / ToGo, 0)
             '***************************** BATTLE ********************************************************
-            If AllTotal(1) >= temabedf Then
-                VarB = DownToday
+            If AllTotal(1) >= DailyAllowance Then
+                TodayScale = DownToday
                 For C As Integer = 1 To DumCs
-                    VarB += CLng(DumC(C - 1, 2))
+                    TodayScale += CLng(DumC(C - 1, 2))
                 Next
-                VarB /= 440
+                TodayScale /= 440
                 ' Under 220 bytes in all the scale rounds to 0, so it is kept at 1 byte per pixel.
-                If VarB < 1 Then VarB = 1
+                If TodayScale < 1 Then TodayScale = 1
                 GraphData(1, 0, 0) = 9
-                GraphData(1, 0, 1) = CInt(Math.Ceiling(DownToday / VarB))
+                GraphData(1, 0, 1) = CInt(Math.Ceiling(DownToday / TodayScale))
                 For C As Integer = 1 To DumCs
-                    EverDave = Math.Round(((CLng(Allowance(0)) * GB) - AllTotal(1)) / ToGo, 0)
-                    GraphData(1, C, 1) = CInt(Math.Ceiling(CLng(DumC(C - 1, 2)) / VarB))
+                    GraphData(1, C, 1) = CInt(Math.Ceiling(CLng(DumC(C - 1, 2)) / TodayScale))
                     If GraphData(1, C - 1, 1) = 0 Then
                         GraphData(1, C, 0) = GraphData(1, C - 1, 0) + 1
                     Else
@@ -453,10 +437,9 @@ Partial Public Class Form1
                 Next
             Else
                 GraphData(1, 0, 0) = 9
-                GraphData(1, 0, 1) = CInt(440 * (DownToday / temabedf * 100) / 100)
+                GraphData(1, 0, 1) = CInt(440 * (DownToday / DailyAllowance * 100) / 100)
                 For C As Integer = 1 To DumCs
-                    Dim BC As Long = Math.Round(((CLng(Allowance(0)) * GB) - AllTotal(1)) / ToGo, 0)
-                    GraphData(1, C, 1) = CInt(440 * (CLng(DumC(C - 1, 2)) / temabedf * 100) / 100)
+                    GraphData(1, C, 1) = CInt(440 * (CLng(DumC(C - 1, 2)) / DailyAllowance * 100) / 100)
                     If GraphData(1, C - 1, 1) = 0 Then
                         GraphData(1, C, 0) = GraphData(1, C - 1, 0) + 1
                     Else
@@ -472,8 +455,8 @@ Partial Public Class Form1
                     'there's more available, show how much more
                     'this method gets the daily limit left,
                     'it's calculated and displayed up top too
-                    mdee = CType(((CLng(Allowance(0)) * GB) - AllTotal(0)) / CLng(ToGo), Long) ' Amount left per day to download
-                    Ladl1.Text = StatStuff(mdee)
+                    LeftPerDay = ((CLng(Allowance(0)) * GB) - AllTotal(0)) / ToGo ' Amount left per day to download
+                    Ladl1.Text = StatStuff(LeftPerDay)
                 End If
             End If
             'display amount left of their allowance for Download
@@ -489,11 +472,10 @@ Partial Public Class Form1
     End Sub
     Public Sub ChangeUserColours()
         For Each C As Control In Me.Controls
-            Dim TmpNom(2) As String
             ' Only controls named like "PLabel_<index>" are coloured, using UsersColours at that
             ' index.
-            TmpNom = Split(C.Name, "_")
-            If TmpNom(0) = "PLabel" Then C.BackColor = UsersColours(TmpNom(1))
+            Dim NameParts() As String = Split(C.Name, "_")
+            If NameParts(0) = "PLabel" Then C.BackColor = UsersColours(NameParts(1))
         Next
         ' The days-used bar takes colour 0, the same colour as this machine's slot.
         Label11.BackColor = UsersColours(0)
