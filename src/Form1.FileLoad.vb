@@ -11,61 +11,60 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub PlaceGraphs()
         Try
-            Dim TmpArray() As String = {"", "", ""}
-            Dim TmpTime() As String = {"", "", ""}
-            Dim tmpInt1, tmpInt2 As Integer
+            Dim TmpArray(), CaptionParts() As String
+            Dim BarIndex, BarRow As Integer
             For Each Graph As Control In Controls
                 TmpArray = Strings.Split(Graph.Name, "_")
                 If TmpArray(0) = "PLabel" Then
                     ' The name parts convert to Integer implicitly. A PLabel name that is
                     ' non-numeric or has fewer than three parts throws into the outer Catch, which
                     ' ends the layout for every remaining control.
-                    tmpInt1 = TmpArray(1)
-                    tmpInt2 = TmpArray(2)
-                    If tmpInt2 = 0 Then
-                        Graph.Location = New Point(GraphData(0, tmpInt1, 0), 116)
-                        Graph.Size = New Size(GraphData(0, tmpInt1, 1), 30)
+                    BarIndex = TmpArray(1)
+                    BarRow = TmpArray(2)
+                    If BarRow = 0 Then
+                        Graph.Location = New Point(GraphData(0, BarIndex, 0), 116)
+                        Graph.Size = New Size(GraphData(0, BarIndex, 1), 30)
                         ' A zero or negative width is raised to 1 and the bar moved one pixel
                         ' right, so an empty share still leaves a visible sliver.
                         If Graph.Size.Width < 1 Then
                             Graph.Size = New Size(1, 30)
                             Graph.Location = New Point(Graph.Location.X + 1, Graph.Location.Y)
                         End If
-                        For Each Tits As Control In Graph.Controls
-                            TmpTime = Strings.Split(Tits.Name, "_")
-                            If TmpTime(0) = "TTLabel" Then
-                                If TmpTime(2) = "0" Then
-                                    Tits.Text = Ltu1.Text
+                        For Each Caption As Control In Graph.Controls
+                            CaptionParts = Strings.Split(Caption.Name, "_")
+                            If CaptionParts(0) = "TTLabel" Then
+                                If CaptionParts(2) = "0" Then
+                                    Caption.Text = Ltu1.Text
                                     ' Child positions are relative to the bar, so subtracting the
                                     ' bar's x pins the caption at a fixed form x. A bar at x=60
                                     ' puts this label at -50, which is form x 10.
-                                    Tits.Location = New Point(-GraphData(0, tmpInt1, 0) + 10, 0)
+                                    Caption.Location = New Point(-GraphData(0, BarIndex, 0) + 10, 0)
                                 Else
-                                    Tits.Text = Ltl1.Text
-                                    Tits.Location = New Point(-GraphData(0, tmpInt1, 0) + 341, 0)
+                                    Caption.Text = Ltl1.Text
+                                    Caption.Location = New Point(-GraphData(0, BarIndex, 0) + 341, 0)
                                 End If
                             End If
                         Next
                     Else
-                        Graph.Location = New Point(GraphData(1, tmpInt1, 0), 297)
-                        Graph.Size = New Size(GraphData(1, tmpInt1, 1), 30)
+                        Graph.Location = New Point(GraphData(1, BarIndex, 0), 297)
+                        Graph.Size = New Size(GraphData(1, BarIndex, 1), 30)
 
                         If Graph.Size.Width < 1 Then
                             Graph.Size = New Size(1, 30)
                             Graph.Location = New Point(Graph.Location.X + 1, Graph.Location.Y)
                         End If
-                        For Each Tits As Control In Graph.Controls
-                            TmpTime = Strings.Split(Tits.Name, "_")
-                            If TmpTime(0) = "BTLabel" Then
-                                If TmpTime(2) = "0" Then
-                                    Tits.Text = Ladu1.Text
-                                    Tits.Location = New Point(-GraphData(1, tmpInt1, 0) + 10, 0)
-                                ElseIf TmpTime(2) = "1" Then
-                                    Tits.Text = Ltt1.Text
-                                    Tits.Location = New Point(-GraphData(1, tmpInt1, 0) + 178, 0)
+                        For Each Caption As Control In Graph.Controls
+                            CaptionParts = Strings.Split(Caption.Name, "_")
+                            If CaptionParts(0) = "BTLabel" Then
+                                If CaptionParts(2) = "0" Then
+                                    Caption.Text = Ladu1.Text
+                                    Caption.Location = New Point(-GraphData(1, BarIndex, 0) + 10, 0)
+                                ElseIf CaptionParts(2) = "1" Then
+                                    Caption.Text = Ltt1.Text
+                                    Caption.Location = New Point(-GraphData(1, BarIndex, 0) + 178, 0)
                                 Else
-                                    Tits.Text = Ladl1.Text
-                                    Tits.Location = New Point(-GraphData(1, tmpInt1, 0) + 341, 0)
+                                    Caption.Text = Ladl1.Text
+                                    Caption.Location = New Point(-GraphData(1, BarIndex, 0) + 341, 0)
                                 End If
                             End If
                         Next
@@ -198,7 +197,6 @@ Partial Public Class Form1
             Dim Tmp As String
             Dim TmpArray(), NumberFields() As String
             Dim TmpLong As Long
-            Dim TmpBool As Boolean
             Try
                 Tmp = File.ReadAllText(Application.StartupPath & DS & "Settings")
                 TmpArray = Split(Tmp, vbCrLf)
@@ -237,8 +235,7 @@ Partial Public Class Form1
                 Try
                     ' A missing or non-Boolean third field leaves UpSecMono and CheckBox4 as they
                     ' were.
-                    TmpBool = NumberFields(2)
-                    UpSecMono = TmpBool
+                    UpSecMono = NumberFields(2)
                     SettingsForm.CheckBox4.Checked = UpSecMono
                 Catch ex As Exception
                 End Try
@@ -309,14 +306,14 @@ Partial Public Class Form1
                 ' On a hostname mismatch the new name is adopted. If the user says this is not a
                 ' new computer, FileMACLoad queues a "HostChange" message from the old name.
                 If CompName <> Dns.GetHostName Then
-                    Dim TempString As String = CompName
+                    Dim OldName As String = CompName
                     CompName = Dns.GetHostName
                     Me.Visible = True
                     Me.Show()
                     Me.Focus()
-                    Dim SelectedUser As MsgBoxResult = MsgBox("This Computer's Hostname has changed." & vbCrLf & "Is This a new computer?", MsgBoxStyle.YesNo, "Add new User to Account?")
-                    If SelectedUser = MsgBoxResult.No Then
-                        OldCompName = TempString
+                    Dim Answer As MsgBoxResult = MsgBox("This Computer's Hostname has changed." & vbCrLf & "Is This a new computer?", MsgBoxStyle.YesNo, "Add new User to Account?")
+                    If Answer = MsgBoxResult.No Then
+                        OldCompName = OldName
                     End If
                 End If
                 SettingsForm.CBUpdate.SelectedIndex = CInt(UpdateNotify)
@@ -359,9 +356,8 @@ Partial Public Class Form1
         Try
 
             If System.IO.File.Exists(Application.StartupPath & DS & GMA) Then
-                Dim DDown, DUp, DToday, UToday As Long
                 Dim TempDate As Date
-                Dim TmpArray(), DumT() As String
+                Dim TmpArray(), ClientFields() As String
                 Dim Tmp As String
 
                 Tmp = File.ReadAllText(Application.StartupPath & DS & GMA)
@@ -417,21 +413,17 @@ Partial Public Class Form1
                 AllTotal(1) = DownToday
                 AllTotal(2) = UpUsed
                 AllTotal(3) = UpToday
-                DDown = DownUsed
-                DToday = DownToday
-                DUp = UpUsed
-                UToday = UpToday
                 DumCs = TmpArray.Length - 16
                 If DumCs > 0 Then
                     For I As Integer = 0 To DumCs - 1
 
-                        DumT = Strings.Split(TmpArray(I + 15), ",")
-                        DumC(I, 0) = DumT(0)
-                        DumC(I, 1) = DumT(1)
-                        DumC(I, 2) = DumT(2)
-                        DumC(I, 3) = DumT(3)
-                        DumC(I, 4) = DumT(4)
-                        DumC(I, 5) = DumT(5)
+                        ClientFields = Strings.Split(TmpArray(I + 15), ",")
+                        DumC(I, 0) = ClientFields(0)
+                        DumC(I, 1) = ClientFields(1)
+                        DumC(I, 2) = ClientFields(2)
+                        DumC(I, 3) = ClientFields(3)
+                        DumC(I, 4) = ClientFields(4)
+                        DumC(I, 5) = ClientFields(5)
                         DumC(I, 6) = DumC(I, 5)
 
                         AllTotal(0) += CLng(DumC(I, 1))
