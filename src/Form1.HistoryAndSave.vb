@@ -17,12 +17,12 @@ Partial Public Class Form1
 
         If File.Exists(Application.StartupPath & DS & GMA & "_H-" & DateTime.Now.Year) Then
             Try
-                Dim AllHis As String = File.ReadAllText(Application.StartupPath & DS & GMA & "_H-" & DateTime.Now.Year)
+                Dim HistoryText As String = File.ReadAllText(Application.StartupPath & DS & GMA & "_H-" & DateTime.Now.Year)
 
                 ' The file holds 16 user blocks separated by a line containing a single "-".
                 ' FileSave ends every value with CRLF, so each block splits into 368 items, and
                 ' the last, empty one is never read.
-                Dim AllHist() As String = Split(AllHis, vbCrLf & "-" & vbCrLf)
+                Dim AllHist() As String = Split(HistoryText, vbCrLf & "-" & vbCrLf)
                 Dim Hist() As String
                 Dim userIndex As Integer = 0
                 Do Until userIndex = 16
@@ -94,28 +94,28 @@ Partial Public Class Form1
         If DateToday = Nothing Then Exit Sub
         If DateToday <> CStr(Date.Today.Date) Then
             'first a history save on DUMbasic's opinion of 'Today' (cuz it's almost Tommarow!)
-            Dim downToday2 As Integer
-            Dim DY As Integer
+            Dim OldDayOfYear As Integer
+            Dim OldYear As Integer
             Try
-                downToday2 = DateTime.Parse(DateToday).DayOfYear
-                DY = DateTime.Parse(DateToday).Year
+                OldDayOfYear = DateTime.Parse(DateToday).DayOfYear
+                OldYear = DateTime.Parse(DateToday).Year
                 HistoryData(0, 0) = CompName
                 ' Stores the finished day under the old date before the counters are zeroed below,
                 ' and only for user 0.
-                HistoryData(0, downToday2) = DownToday
+                HistoryData(0, OldDayOfYear) = DownToday
                 If Not IO.Directory.Exists(Application.StartupPath & DS & "Backup") Then
                     System.IO.Directory.CreateDirectory(Application.StartupPath & DS & "Backup")
                 End If
                 'keep backups upto date
                 File.Copy(Application.StartupPath & DS & "Settings", Application.StartupPath & DS & "Backup" & DS & "Settings", True)
                 File.Copy(Application.StartupPath & DS & GMA, Application.StartupPath & DS & "Backup" & DS & GMA, True)
-                File.Copy(Application.StartupPath & DS & GMA & "_H-" & CStr(DY), Application.StartupPath & DS & "Backup" & DS & GMA & "_H-" & CStr(DY), True)
+                File.Copy(Application.StartupPath & DS & GMA & "_H-" & CStr(OldYear), Application.StartupPath & DS & "Backup" & DS & GMA & "_H-" & CStr(OldYear), True)
             Catch ex As Exception
                 Doah &= TimeString & " Error Creating/Updating Backups: " & ex.Message & vbCrLf
             End Try
-            ' DY stays 0 if DateToday failed to parse, so that case also clears the history, as
+            ' OldYear stays 0 if DateToday failed to parse, so that case also clears the history, as
             ' does a year change. Only the in-memory grid is reset here.
-            If DateTime.Now.Year <> DY Then
+            If DateTime.Now.Year <> OldYear Then
                 HistoryCreate()
             End If
             DownToday = 0
@@ -393,17 +393,17 @@ Partial Public Class Form1
             End If
 
             If GMA <> Nothing Then
-                Dim HistoryGet As String = Nothing
+                Dim SavedHistory As String = Nothing
                 Wha = "Compiliing History Database."
-                For ALA = 0 To 15
-                    For DuMD = 0 To 366
-                        HistoryGet &= HistoryData(ALA, DuMD) & vbCrLf
+                For UserIndex = 0 To 15
+                    For DayIndex = 0 To 366
+                        SavedHistory &= HistoryData(UserIndex, DayIndex) & vbCrLf
                     Next
-                    HistoryGet &= vbCrLf & "-" & vbCrLf
+                    SavedHistory &= vbCrLf & "-" & vbCrLf
                 Next
                 Try
                     Wha = "Writing History File to disk."
-                    File.WriteAllText(Application.StartupPath & DS & GMA & "_H-" & CStr(DateTime.Now.Year), HistoryGet)
+                    File.WriteAllText(Application.StartupPath & DS & GMA & "_H-" & CStr(DateTime.Now.Year), SavedHistory)
                 Catch ex As Exception
                     If Not Disposing Then
                         Doah &= TimeString & " Error updating History file: " & ex.Message & vbCrLf
