@@ -178,11 +178,11 @@ Partial Public Class Form1
     ''' download and upload per second.
     ''' </summary>
     Sub ListShit()
-        Dim fudgeResult As TimeSpan
+        Dim SinceLastRate As TimeSpan
         If DumCs > 0 Then
             Dim NowClock As DateTime = DateTime.Now
             Try
-                Dim TcDin, TcDout, Tc4DTin, Tc4DTout As Long
+                Dim ClientTotal, ClientToday, ClientDownSec, ClientUpSec As Long
                 Dim LastSeen As TimeSpan
 
                 ListBox1.BeginUpdate()
@@ -196,21 +196,21 @@ Partial Public Class Form1
                 ListBox1.Items.Add("----- " & DumCs & " Other Known DUMbasic Clients -----")
 
                 For p = 0 To (DumCs - 1)
-                    TcDin = DumC(p, 1)
-                    TcDout = DumC(p, 2)
-                    Tc4DTin = DumC(p, 7)
-                    Tc4DTout = DumC(p, 8)
+                    ClientTotal = DumC(p, 1)
+                    ClientToday = DumC(p, 2)
+                    ClientDownSec = DumC(p, 7)
+                    ClientUpSec = DumC(p, 8)
                     ' Rates are cleared after being read, so each listing shows only rates
                     ' received since the previous one.
                     DumC(p, 7) = "0"
                     DumC(p, 8) = "0"
                     ListBox1.Items.Add("-----------------------------------------------------------")
-                    ListBox1.Items.Add(DumC(p, 0) & ": " & StatStuff(TcDin) & "  (" & StatStuff(TcDout) & " Today)")
-                    fudgeResult = NowClock.Subtract(DateTime.Parse(DumC(p, 6)))
+                    ListBox1.Items.Add(DumC(p, 0) & ": " & StatStuff(ClientTotal) & "  (" & StatStuff(ClientToday) & " Today)")
+                    SinceLastRate = NowClock.Subtract(DateTime.Parse(DumC(p, 6)))
                     ' Live rates are shown only if the last rate arrived under 5 seconds ago.
                     ' Otherwise the time since last seen is shown.
-                    If fudgeResult.TotalSeconds < 5 Then
-                        ListBox1.Items.Add("Download: " & StatStuff(Tc4DTin) & "/s | Upload: " & StatStuff(Tc4DTout) & "/s")
+                    If SinceLastRate.TotalSeconds < 5 Then
+                        ListBox1.Items.Add("Download: " & StatStuff(ClientDownSec) & "/s | Upload: " & StatStuff(ClientUpSec) & "/s")
                     Else
                         LastSeen = NowClock.Subtract(DateTime.Parse(DumC(p, 5)))
                         ListBox1.Items.Add("Last seen: " & LastSeen.Days & "Days, " & LastSeen.Hours & "Hours, " & LastSeen.Minutes & "Mins.")
@@ -358,14 +358,14 @@ Partial Public Class Form1
         Button4.ForeColor = TextColour
     End Sub
     Private Sub CopyAllToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyAllToolStripMenuItem.Click
-        Dim AllAll As String = Nothing
+        Dim AllLines As String = Nothing
         Clipboard.Clear()
-        For LiCo = 0 To ListBox1.Items.Count - 1
+        For LineIndex = 0 To ListBox1.Items.Count - 1
             ' Nothing concatenates as an empty string, so the first line needs no special case.
-            AllAll = AllAll & CStr(ListBox1.Items(LiCo)) & vbCrLf
+            AllLines = AllLines & CStr(ListBox1.Items(LineIndex)) & vbCrLf
         Next
         ' An empty list leaves the clipboard empty: SetText refuses an empty text.
-        If AllAll <> Nothing Then Clipboard.SetText(AllAll)
+        If AllLines <> Nothing Then Clipboard.SetText(AllLines)
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         WindowState = FormWindowState.Minimized
@@ -441,12 +441,11 @@ Partial Public Class Form1
         If Connected = False Then Exit Sub
         Router = True
 
-        Dim GResultVersion As String
         Try
             Dim GWC As New System.Net.WebClient
-            GResultVersion = GWC.DownloadString("http://www.dumbasic.example/DUMbasic_Version")
+            GWC.DownloadString("http://www.dumbasic.example/DUMbasic_Version")
 
-        Catch ggg As Exception
+        Catch ex As Exception
         End Try
 
         ' This LanIP value skips the arp lookup and uses a fixed GMA name.
@@ -491,14 +490,13 @@ Partial Public Class Form1
 
         Try
             Dim pInfo As ProcessStartInfo = New ProcessStartInfo()
-            Dim p As Process = New Process()
             pInfo.FileName = "arp"
             pInfo.RedirectStandardInput = False
             pInfo.RedirectStandardOutput = True
             pInfo.Arguments = "-a " & GIP
             pInfo.CreateNoWindow = True
             pInfo.UseShellExecute = False
-            p = Process.Start(pInfo)
+            Dim p As Process = Process.Start(pInfo)
             arp = p.StandardOutput.ReadToEnd
             p.WaitForExit()
             p.Dispose()
@@ -508,8 +506,8 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            Dim parsed() As String = Split(arp, System.Environment.NewLine)
-            For Each s As String In parsed
+            Dim ARPlines() As String = Split(arp, System.Environment.NewLine)
+            For Each s As String In ARPlines
                 ' The first output line holding the gateway address as a whole address is taken as
                 ' its entry, so a header naming a longer local address (.10 for gateway .1) is not.
                 If System.Text.RegularExpressions.Regex.IsMatch(s, "\b" & System.Text.RegularExpressions.Regex.Escape(GIP) & "\b") Then
@@ -521,17 +519,17 @@ Partial Public Class Form1
             Router = False
             Exit Sub
 NextBit:
-            Dim NewARPline As String() = Split(ARPline, " ")
+            Dim ARPwords As String() = Split(ARPline, " ")
 
-            For Each word As String In NewARPline
+            For Each word As String In ARPwords
                 ' A MAC written as six two-digit pairs is 17 characters long. Dash and colon forms
                 ' are both accepted, and the colon form is rewritten with dashes.
                 If word.length = 17 Then
                     If word.Contains("-") And word(2) = "-" And word(5) = "-" And word(8) = "-" And word(11) = "-" And word(14) = "-" Then
                         GMA = word
                     ElseIf word.Contains(":") And word(2) = ":" And word(5) = ":" And word(8) = ":" And word(11) = ":" And word(14) = ":" Then
-                        Dim RawMAdds() As String = Split(word, ":")
-                        GMA = RawMAdds(0) & "-" & RawMAdds(1) & "-" & RawMAdds(2) & "-" & RawMAdds(3) & "-" & RawMAdds(4) & "-" & RawMAdds(5)
+                        Dim MACParts() As String = Split(word, ":")
+                        GMA = MACParts(0) & "-" & MACParts(1) & "-" & MACParts(2) & "-" & MACParts(3) & "-" & MACParts(4) & "-" & MACParts(5)
                     End If
                     ' An all-zero MAC is treated as not found.
                     If GMA = "00-00-00-00-00-00" Then
@@ -561,10 +559,10 @@ GotMAC:
                 End If
             End If
 
-        Catch dg As Exception
+        Catch ex As Exception
             ' Errors are only shown to the user outside the first run.
             If FirstRun = False Then
-                Doah = Doah & TimeString & " Error Getting MAC Address:" & vbCrLf & "arp Output: " & arp & vbCrLf & "ex.Message: " & dg.Message & vbCrLf
+                Doah = Doah & TimeString & " Error Getting MAC Address:" & vbCrLf & "arp Output: " & arp & vbCrLf & "ex.Message: " & ex.Message & vbCrLf
                 MsgBox("Error Getting MAC Address , Please let Max know" & vbCrLf & "More Details in today's Log in the DUMbasic Folder.", vbExclamation, "Dumb Error")
             End If
         End Try
