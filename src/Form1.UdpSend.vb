@@ -16,20 +16,20 @@ Partial Public Class Form1
         ' even if they sit inside a container.
         Ldu2.ForeColor = TextColour
         Ldl2.ForeColor = TextColour
-        Dim drd(2) As Integer
-        drd(0) = TextColour.R - &H40
-        drd(1) = TextColour.G - &H40
-        drd(2) = TextColour.B - &H40
+        Dim Darker(2) As Integer
+        Darker(0) = TextColour.R - &H40
+        Darker(1) = TextColour.G - &H40
+        Darker(2) = TextColour.B - &H40
         Dim d As Integer = 0
         Do
-            If drd(d) < 0 Then drd(d) = 0
+            If Darker(d) < 0 Then Darker(d) = 0
             d = d + 1
         Loop Until d = 3
         ' Each channel is darkened by 64 and held at 0 so FromArgb gets no negative value, e.g.
         ' R=200 gives 136 and R=30 gives 0.
-        Dim dc As Color = Color.FromArgb(&HFF, drd(0), drd(1), drd(2))
-        Label12.ForeColor = dc
-        Label13.ForeColor = dc
+        Dim DarkColour As Color = Color.FromArgb(&HFF, Darker(0), Darker(1), Darker(2))
+        Label12.ForeColor = DarkColour
+        Label13.ForeColor = DarkColour
         ' This loop is outside any Try, so SettingsForm must already exist when this runs.
         For Each myControl As Control In SettingsForm.Controls
             myControl.ForeColor = TextColour
@@ -61,15 +61,15 @@ Partial Public Class Form1
         ' UDP_Send.
         If GMA <> Nothing And Connected = True And Replying = False And Pinging = False Then 'Check first that a gateway and connection exist - Otherwise no point sending the data
             Dim SendBytes As Byte() 'The text to send in bytes
-            Dim Succeeded As Integer 'How many bytes were successfully sent? This is used for accounting for UDP Packet size
+            Dim SentBytes As Integer 'How many bytes were successfully sent? This is used for accounting for UDP Packet size
             Try
                 SendBytes = System.Text.Encoding.UTF8.GetBytes("UpSec," + CompName + "," + Dsec.ToString + "," + Usec.ToString + ",") 'Convert text to be sent into bytes
                 ' LanIP must hold the first three parts with their trailing dot, so "192.168.1."
                 ' gives the broadcast address 192.168.1.255.
-                Succeeded = UDPupSec.Send(SendBytes, SendBytes.Length, New Net.IPEndPoint(IPAddress.Parse(LanIP & "255"), SendPort)) 'Send text and record number of bytes sent (TakeOffOut is used to track the size of UDP Packets to be accounted for later as total bandwidth used)
+                SentBytes = UDPupSec.Send(SendBytes, SendBytes.Length, New Net.IPEndPoint(IPAddress.Parse(LanIP & "255"), SendPort)) 'Send text and record number of bytes sent (TakeOffOut is used to track the size of UDP Packets to be accounted for later as total bandwidth used)
                 ' Adds the bytes actually sent plus UpOff, e.g. a 40 byte message with UpOff of 28
                 ' adds 68 to TakeOffOut.
-                TakeOffOut = TakeOffOut + (Succeeded + UpOff)
+                TakeOffOut = TakeOffOut + (SentBytes + UpOff)
             Catch ex As Exception
                 Doah += TimeString() + " UDP_UpSec Error: " + ex.Message + vbNewLine
                 ' The failed socket is replaced by a new non-blocking one so the next call can
@@ -113,10 +113,10 @@ Partial Public Class Form1
                 Dim SendBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(UDPstring + System.DateTime.Now.ToString + ",") 'Converts composed text into bytes
                 broadcast = IPAddress.Parse(LanIP & "255") 'Creates the broadcast address
                 EndPoint = New IPEndPoint(broadcast, SendPort) 'Sets the endpoint
-                Dim Succeeded As Integer = UDPclient.Send(SendBytes, SendBytes.Length, EndPoint) 'Sends the actual ping
+                Dim SentBytes As Integer = UDPclient.Send(SendBytes, SendBytes.Length, EndPoint) 'Sends the actual ping
                 'Accounting for UDP Packet Sent size:
-                TakeOffOut = TakeOffOut + (Succeeded + UpOff) 'Becuase upsec/downsec include the waste bandwidth from the waazzup pings
-                TakeOffIn = TakeOffIn + (Succeeded + DownOff)
+                TakeOffOut = TakeOffOut + (SentBytes + UpOff) 'Becuase upsec/downsec include the waste bandwidth from the waazzup pings
+                TakeOffIn = TakeOffIn + (SentBytes + DownOff)
             Catch ex As Exception
                 Doah += TimeString() + " UDP_Send Error: " + ex.Message + vbNewLine
             Finally
