@@ -38,19 +38,19 @@ Partial Public Class Form1
     End Sub
     Public Sub CancelOverRide()
         'Needed In case the changes failed to upload (prevents future problems)
-        Dim STD(5) As String
-        STD(0) = SettingsForm.sWIL
-        STD(1) = SettingsForm.sRday(0)
-        STD(2) = SettingsForm.sAllowance(0)
-        STD(3) = SettingsForm.sAllowance(1)
-        STD(4) = SettingsForm.sTimeLimit(0)
-        STD(5) = SettingsForm.sTimeLimit(1)
+        Dim Saved(5) As String
+        Saved(0) = SettingsForm.sWIL
+        Saved(1) = SettingsForm.sRday(0)
+        Saved(2) = SettingsForm.sAllowance(0)
+        Saved(3) = SettingsForm.sAllowance(1)
+        Saved(4) = SettingsForm.sTimeLimit(0)
+        Saved(5) = SettingsForm.sTimeLimit(1)
         For k = 0 To 2
-            If STD(k) = Nothing Then
+            If Saved(k) = Nothing Then
                 Exit Sub
             End If
         Next
-        If STD(0) <> WIL Or STD(1) <> Rday(0) Or STD(2) <> Allowance(0) Or STD(3) <> Allowance(1) Or STD(4) <> TimeLimit(0) Or STD(5) <> TimeLimit(1) Then
+        If Saved(0) <> WIL Or Saved(1) <> Rday(0) Or Saved(2) <> Allowance(0) Or Saved(3) <> Allowance(1) Or Saved(4) <> TimeLimit(0) Or Saved(5) <> TimeLimit(1) Then
             SettingsForm.CBWIL.SelectedIndex = WIL
             SettingsForm.ComboBox2.Text = Rday(0)
             SettingsForm.ComboBox3.Text = Allowance(0)
@@ -63,8 +63,8 @@ Partial Public Class Form1
 
     Public Sub WebUpdateCheck()
         Try
-            Dim Wupd As New WebClient
-            Dim WebVersion As String = Wupd.DownloadString("http://www.dumbasic-updates.example/DUMbasic_Version")
+            Dim VersionClient As New WebClient
+            Dim WebVersion As String = VersionClient.DownloadString("http://www.dumbasic-updates.example/DUMbasic_Version")
             If WebVersion > VersionNo Then
                 If UpdateNotify <> "0" Then
                     Dim Msg As MsgBoxResult = MsgBox("There is a new version of DUMbasic Available." & vbNewLine & "Do you wish to upgrade from v" & Application.ProductVersion & " to v" & WebVersion & " ?", MsgBoxStyle.YesNo + 0, "Upgrade Now?")
@@ -87,8 +87,7 @@ Partial Public Class Form1
                         Thread.Sleep(250)
                     End If
                 End While
-                Dim CorExt As String = Application.ExecutablePath
-                IO.File.Copy(CorExt, Application.StartupPath & DS & "Backup" & DS & "DUMbasic.exe", True)
+                IO.File.Copy(Application.ExecutablePath, Application.StartupPath & DS & "Backup" & DS & "DUMbasic.exe", True)
                 While True
                     Application.DoEvents()
                     If IO.File.Exists(Application.StartupPath & DS & "Backup" & DS & "DUMbasic.exe") Then
@@ -116,8 +115,8 @@ Partial Public Class Form1
         Catch ex As Exception
             If ex.Message.StartsWith("The remote name could not be resolved") Or ex.Message = "Unable to connect to the remote server" Then
                 Try
-                    Dim Nolo As New WebClient
-                    Dim Hmm As String = Nolo.DownloadString("http://www.google.com")
+                    Dim Probe As New WebClient
+                    Probe.DownloadString("http://www.google.com")
                 Catch ex2 As Exception
                     Lts.Text = "No Internet Detected"
                 End Try
@@ -143,7 +142,7 @@ Partial Public Class Form1
     End Sub
 
 #Region " Non Crucial Delegates "
-    Public Delegate Sub StringDelegate(ByVal hmm As String)
+    Public Delegate Sub StringDelegate(ByVal Change As String)
     Public Delegate Sub EmptyDelegate()
     Public Delegate Sub IntDelegate(ByVal x As Integer)
 #End Region
