@@ -16,16 +16,16 @@ Partial Public Class Form1
 
         Dim StuffDate As Date
         Dim ErrMsg As String = "Listening for connection: "
-        Dim Customer As String = "No Address"
+        Dim RemoteAddress As String = "No Address"
         Dim Reply As String = vbNullString
-        Dim b() As Byte = System.Text.Encoding.UTF8.GetBytes("hmm")
-        Dim B2() As Byte
-        Dim Blah As String = Nothing
-        Dim de As New StringDelegate(AddressOf CallSettings)
+        Dim Answer() As Byte = System.Text.Encoding.UTF8.GetBytes("hmm")
+        Dim HistoryAnswer() As Byte
+        Dim ReceivedText As String = Nothing
+        Dim SettingsCall As New StringDelegate(AddressOf CallSettings)
         Dim ParsedRemoteEndpoint As System.Net.IPEndPoint
         Dim remotePoint As New System.Net.IPEndPoint(System.Net.IPAddress.Any, 0)
-        Dim ISPDelay As Boolean = False
-        Dim Overide As Boolean = False
+        Dim ClientAdded As Boolean = False
+        Dim AccountChanged As Boolean = False
 
         Try
             ErrMsg = "Accepting Connection: "
@@ -64,34 +64,34 @@ Partial Public Class Form1
                 End If
                 Exit Try
             End If
-            Customer = ParsedRemoteEndpoint.Address.ToString
+            RemoteAddress = ParsedRemoteEndpoint.Address.ToString
             If SettingsForm.TextBox3.Text <> "1" Then TakeOffIn += StuffReceived.Length + DownOff
             ErrMsg = "Splitting data: "
-            Blah = System.Text.Encoding.UTF8.GetString(StuffReceived)
-            Dim Stuff() As String = Split(Blah, ",")
+            ReceivedText = System.Text.Encoding.UTF8.GetString(StuffReceived)
+            Dim Stuff() As String = Split(ReceivedText, ",")
             ErrMsg = "Dimming Reply, Stuff, TimeDiff, Dcheck: "
-            Dim Duh As String
+            Dim AccountReply As String
             Dim Dcheck As Date
             Dim TimeDiff As TimeSpan
-            Duh = ","
+            AccountReply = ","
             ErrMsg = "Checking that this is a valid DUM Client: "
 
             'Handeling Upsecs first
             If Stuff(0) = "UpSec" Then
-                For Moo As Integer = 0 To DumCs - 1
-                    If DumC(Moo, 0) = Stuff(1) Then
+                For Client As Integer = 0 To DumCs - 1
+                    If DumC(Client, 0) = Stuff(1) Then
                         ErrMsg = "UpSeccing " & Stuff(1) & ": "
                         Try
                             ErrMsg = "UpSeccing " & Stuff(1) & "Download amount: "
-                            DumC(Moo, 1) = CStr(CLng(DumC(Moo, 1)) + CLng(Stuff(2)))
-                            DumC(Moo, 2) = CStr(CLng(DumC(Moo, 2)) + CLng(Stuff(2)))
+                            DumC(Client, 1) = CStr(CLng(DumC(Client, 1)) + CLng(Stuff(2)))
+                            DumC(Client, 2) = CStr(CLng(DumC(Client, 2)) + CLng(Stuff(2)))
                             ErrMsg = "UpSeccing " & Stuff(1) & "Upload amount: "
-                            DumC(Moo, 3) = CStr(CLng(DumC(Moo, 3)) + CLng(Stuff(3)))
-                            DumC(Moo, 4) = CStr(CLng(DumC(Moo, 4)) + CLng(Stuff(3)))
+                            DumC(Client, 3) = CStr(CLng(DumC(Client, 3)) + CLng(Stuff(3)))
+                            DumC(Client, 4) = CStr(CLng(DumC(Client, 4)) + CLng(Stuff(3)))
                             ErrMsg = "UpSeccing " & Stuff(1) & "Other Details: "
-                            DumC(Moo, 6) = Date.Now.ToString
-                            DumC(Moo, 7) = Stuff(2)
-                            DumC(Moo, 8) = Stuff(3)
+                            DumC(Client, 6) = Date.Now.ToString
+                            DumC(Client, 7) = Stuff(2)
+                            DumC(Client, 8) = Stuff(3)
                             Exit Sub
                         Catch ex As Exception
                             Doah += TimeString & " Upsec Error: " & ex.Message & vbCrLf
@@ -104,23 +104,23 @@ Partial Public Class Form1
 
                 ErrMsg = "Server-Side Code begin: "
                 If Stuff(1) < VersionNo Then  ' & "," is to clear last buffer (make sure the number is exactly what it was before) otherwise it adds a buffer "3.0.0.7" becomes "3.0.0.7," and "3.0.0.6"
-                    b = System.Text.Encoding.UTF8.GetBytes("Update," & VersionNo & ",")
+                    Answer = System.Text.Encoding.UTF8.GetBytes("Update," & VersionNo & ",")
                 Else
                     ErrMsg = "Parsing DateTime: "
                     If Date.TryParse(Stuff(Stuff.Length - 2), StuffDate) Then
                     Else
-                        b = System.Text.Encoding.UTF8.GetBytes("UnmanagedIncommingToServer")
-                        Doah += TimeString & "Failed Parsing DateTime of " & Stuff(2) & " / " & Stuff(3) & ": " & Stuff(Stuff.Length - 2) & "   " & Customer & ": " & vbCrLf
-                        Doah += "Blah: " & Blah
-                        GoTo EndOn3
+                        Answer = System.Text.Encoding.UTF8.GetBytes("UnmanagedIncommingToServer")
+                        Doah += TimeString & "Failed Parsing DateTime of " & Stuff(2) & " / " & Stuff(3) & ": " & Stuff(Stuff.Length - 2) & "   " & RemoteAddress & ": " & vbCrLf
+                        Doah += "Blah: " & ReceivedText
+                        GoTo SendAnswer
                     End If
 
                     ErrMsg = "Checking the Time: "
                     TimeDiff = Date.Now.Subtract(StuffDate)
                     If TimeDiff.TotalMinutes > 5 Or TimeDiff.TotalMinutes < -5 Then
-                        b = System.Text.Encoding.UTF8.GetBytes("Time," & Date.Now & ",")
-                        Doah += TimeString & " Wrong Time: " & Stuff(2) & " / " & Stuff(3) & " | ReceiveFrom : " & Customer & " | Minutes out = " & CStr(TimeDiff.TotalMinutes) & vbCrLf
-                        GoTo EndOn3
+                        Answer = System.Text.Encoding.UTF8.GetBytes("Time," & Date.Now & ",")
+                        Doah += TimeString & " Wrong Time: " & Stuff(2) & " / " & Stuff(3) & " | ReceiveFrom : " & RemoteAddress & " | Minutes out = " & CStr(TimeDiff.TotalMinutes) & vbCrLf
+                        GoTo SendAnswer
                     End If
 
                     ErrMsg = "(Server)Looking at account: "
@@ -143,7 +143,7 @@ Partial Public Class Form1
                                     ' The answer leaves the renamed computer out, as it does any pinging one.
                                     Stuff(3) = Stuff(8)
                                 End If
-                                ErrMsg = "(Server) Checking-in: " & DumC(f, 0) & " + " & Blah & " | " & Customer & ": "
+                                ErrMsg = "(Server) Checking-in: " & DumC(f, 0) & " + " & ReceivedText & " | " & RemoteAddress & ": "
                                 DumC(f, 1) = Stuff(4)
                                 DumC(f, 2) = Stuff(5)
                                 DumC(f, 3) = Stuff(6)
@@ -170,9 +170,9 @@ Partial Public Class Form1
 
                         Dim TempPos As Integer = DumCs
                         If DumCs >= v Then  'If user is Recorded in Droppouts, or is more recent 
-                            For Mor As Integer = DumCs - 1 To v Step -1
-                                For Moo As Integer = 0 To 8
-                                    DumC(Mor + 1, Moo) = DumC(Mor, Moo) 'Shimmy all successors backwards
+                            For Row As Integer = DumCs - 1 To v Step -1
+                                For Col As Integer = 0 To 8
+                                    DumC(Row + 1, Col) = DumC(Row, Col) 'Shimmy all successors backwards
                                 Next
                             Next
                             TempPos = v 'This is to put the user back into their time(lowercase T) slot
@@ -182,7 +182,7 @@ Partial Public Class Form1
                                 HistoryData(DataPos, R) = "0"
                             Next
                             HistoryData(DataPos, 0) = Stuff(3)
-                            Doah += TimeString & " (Server) New Client: " & Stuff(3) & "   " & Customer & vbCrLf
+                            Doah += TimeString & " (Server) New Client: " & Stuff(3) & "   " & RemoteAddress & vbCrLf
                         End If
                         DumC(TempPos, 0) = Stuff(3)
                         DumC(TempPos, 1) = Stuff(4)
@@ -192,23 +192,22 @@ Partial Public Class Form1
                         DumC(TempPos, 5) = Date.Now.ToString ' ALWAYS want it to save the Date.
                         DumC(TempPos, 6) = DumC(TempPos, 5)
                         DumCs += 1
-                        ISPDelay = True
+                        ClientAdded = True
                     Else 'ok there was no account and there is no room, UH-OH. You are going to have to turn me down I'm afraid. 
-                        ErrMsg = "Too Many Users: " & Stuff(2) & " / " & Stuff(3) & "   " & Customer & ": "
-                        b = System.Text.Encoding.UTF8.GetBytes("TMU!,")
-                        GoTo EndOn3
+                        ErrMsg = "Too Many Users: " & Stuff(2) & " / " & Stuff(3) & "   " & RemoteAddress & ": "
+                        Answer = System.Text.Encoding.UTF8.GetBytes("TMU!,")
+                        GoTo SendAnswer
                     End If
 AccountFound:
-                    Duh = Duh & WIL & "," & ResetDate & "," & CStr(Allowance(0)) & "," & CStr(Allowance(1)) & "," & CStr(TimeLimit(0)) & "," & CStr(TimeLimit(1)) & ","
-                    Duh = Duh & CompName & "," & DownUsed & "," & DownToday & "," & UpUsed & "," & UpToday & "," & Date.Now.ToString & ","
-                    For DFC As Integer = 0 To DumCs - 1
-                        If DumC(DFC, 0) = Stuff(3) Then Continue For
-                        Dcheck = Date.Parse(CStr(DumC(DFC, 5)))
-                        If Date.Compare(StuffDate.Date, Dcheck.Date) <> 0 Then DumC(DFC, 2) = "0"
-                        Duh = Duh & DumC(DFC, 0) & "," & DumC(DFC, 1) & "," & DumC(DFC, 2) & "," & DumC(DFC, 3) & "," & DumC(DFC, 4) & "," & DumC(DFC, 5) & ","
+                    AccountReply = AccountReply & WIL & "," & ResetDate & "," & CStr(Allowance(0)) & "," & CStr(Allowance(1)) & "," & CStr(TimeLimit(0)) & "," & CStr(TimeLimit(1)) & ","
+                    AccountReply = AccountReply & CompName & "," & DownUsed & "," & DownToday & "," & UpUsed & "," & UpToday & "," & Date.Now.ToString & ","
+                    For Client As Integer = 0 To DumCs - 1
+                        If DumC(Client, 0) = Stuff(3) Then Continue For
+                        Dcheck = Date.Parse(CStr(DumC(Client, 5)))
+                        If Date.Compare(StuffDate.Date, Dcheck.Date) <> 0 Then DumC(Client, 2) = "0"
+                        AccountReply = AccountReply & DumC(Client, 0) & "," & DumC(Client, 1) & "," & DumC(Client, 2) & "," & DumC(Client, 3) & "," & DumC(Client, 4) & "," & DumC(Client, 5) & ","
                     Next
-                    Dim WazReply As String = "Waaaaazuuuuuuuup!!!" & Duh
-                    b = System.Text.Encoding.UTF8.GetBytes(WazReply)
+                    Answer = System.Text.Encoding.UTF8.GetBytes("Waaaaazuuuuuuuup!!!" & AccountReply)
                 End If
 
             ElseIf Stuff(0) = "OverRide" Then ' (This is where I handle data from a OverRide)
@@ -216,7 +215,7 @@ AccountFound:
 
                 Try
                     StuffDate = Date.Parse(Stuff(5))
-                    Doah += TimeString & " OverRide Received: " & Stuff(2) & " / " & Stuff(3) & "   " & Customer & _
+                    Doah += TimeString & " OverRide Received: " & Stuff(2) & " / " & Stuff(3) & "   " & RemoteAddress & _
                     vbCrLf & "WIL Was " & WIL & ", Now " & Stuff(4) & vbCrLf & "ResetDate was " & ResetDate & _
                     ", Now " & Stuff(5) & vbCrLf & "Download Allowance was " & Allowance(0) & ", Now " & Stuff(6) & vbCrLf & "Upload Allowance was " & _
                     Allowance(1) & ", Now " & Stuff(7) & vbCrLf & "Limit Start Time was " & TimeLimit(0) & ", Now " & Stuff(8) & vbCrLf & _
@@ -228,12 +227,12 @@ AccountFound:
                     Allowance(1) = Stuff(7)
                     TimeLimit(0) = Stuff(8)
                     TimeLimit(1) = Stuff(9)
-                    Overide = True
-                    b = System.Text.Encoding.UTF8.GetBytes("OverRideC,OK,")
+                    AccountChanged = True
+                    Answer = System.Text.Encoding.UTF8.GetBytes("OverRideC,OK,")
 
                 Catch ex As Exception
-                    Doah += TimeString & " OverRide Update failed - Likely a corrupted communication: " & Blah & vbCrLf
-                    Invoke(de, "OverRideOK")
+                    Doah += TimeString & " OverRide Update failed - Likely a corrupted communication: " & ReceivedText & vbCrLf
+                    Invoke(SettingsCall, "OverRideOK")
                     Exit Sub
                 End Try
             ElseIf Stuff(0) = "Waaaaazuuuuuuuup!!!" Then
@@ -252,11 +251,11 @@ AccountFound:
                         Allowance(1) = Stuff(4)
                         TimeLimit(0) = Stuff(5)
                         TimeLimit(1) = Stuff(6)
-                        If FirstRun = False Then Doah += TimeString & " Account details have been updated from " & Customer & vbCrLf
-                        Overide = True
+                        If FirstRun = False Then Doah += TimeString & " Account details have been updated from " & RemoteAddress & vbCrLf
+                        AccountChanged = True
                     Catch ex As Exception
-                        Doah += TimeString & " Updating Account Details failed - Likely a corrupted communication: " & Blah & vbCrLf
-                        Invoke(de, "OverRideOK")
+                        Doah += TimeString & " Updating Account Details failed - Likely a corrupted communication: " & ReceivedText & vbCrLf
+                        Invoke(SettingsCall, "OverRideOK")
                         Exit Try
                     End Try
                 End If
@@ -265,29 +264,29 @@ AccountFound:
                 'Stuff.Length - Db/Ac + (Number of agrs in db) = 7 + (Num DUMs * 6)
                 If NumEps > 0 Then
                     For er As Integer = 0 To NumEps - 1
-                        For Tank As Integer = 0 To DumCs - 1
-                            If DumC(Tank, 0) = Stuff(6 * er + 7) Then
+                        For Client As Integer = 0 To DumCs - 1
+                            If DumC(Client, 0) = Stuff(6 * er + 7) Then
                                 ErrMsg = "Parsing Client's Last Seen"
                                 If Date.TryParse(Stuff(6 * er + 12), StuffDate) Then
                                 Else
-                                    Doah += TimeString & " Parsing DateTime of " & Stuff(2) & " / " & Stuff(3) & " Failed: " & Stuff(6 * er + 12) & "   " & Customer & vbCrLf
+                                    Doah += TimeString & " Parsing DateTime of " & Stuff(2) & " / " & Stuff(3) & " Failed: " & Stuff(6 * er + 12) & "   " & RemoteAddress & vbCrLf
                                     Exit Sub
                                 End If
                                 ErrMsg = "Comparing Last Seen times"
-                                If StuffDate.Subtract(Date.Parse(DumC(Tank, 5))).TotalSeconds > 0 Then
-                                    ErrMsg = TimeString & vbTab & "updating details: " & GMA & " / " & Blah & " | " & Customer
-                                    DumC(Tank, 1) = Stuff(6 * er + 8)
-                                    DumC(Tank, 2) = Stuff(6 * er + 9)
-                                    DumC(Tank, 3) = Stuff(6 * er + 10)
-                                    DumC(Tank, 4) = Stuff(6 * er + 11)
+                                If StuffDate.Subtract(Date.Parse(DumC(Client, 5))).TotalSeconds > 0 Then
+                                    ErrMsg = TimeString & vbTab & "updating details: " & GMA & " / " & ReceivedText & " | " & RemoteAddress
+                                    DumC(Client, 1) = Stuff(6 * er + 8)
+                                    DumC(Client, 2) = Stuff(6 * er + 9)
+                                    DumC(Client, 3) = Stuff(6 * er + 10)
+                                    DumC(Client, 4) = Stuff(6 * er + 11)
                                     If er = 0 Then 'This is to say that the first and only the first Epass is that epass' last seen date
-                                        DumC(Tank, 5) = Date.Now.ToString()
-                                        DumC(Tank, 6) = DumC(Tank, 5)
+                                        DumC(Client, 5) = Date.Now.ToString()
+                                        DumC(Client, 6) = DumC(Client, 5)
                                     Else
-                                        DumC(Tank, 5) = Stuff(6 * er + 12)
+                                        DumC(Client, 5) = Stuff(6 * er + 12)
                                     End If
                                 End If
-                                GoTo EndLoop1
+                                GoTo NextEntry
                             End If
                         Next
                         If DumCs < 15 Then
@@ -306,9 +305,9 @@ AccountFound:
 
                             Dim TempPos As Integer = DumCs
                             If DumCs >= v Then  'If user is Recorded in Droppouts, or is more recent 
-                                For Mor As Integer = DumCs - 1 To v Step -1
-                                    For Moo As Integer = 0 To 8
-                                        DumC(Mor + 1, Moo) = DumC(Mor, Moo) 'Shimmy all successors backwards
+                                For Row As Integer = DumCs - 1 To v Step -1
+                                    For Col As Integer = 0 To 8
+                                        DumC(Row + 1, Col) = DumC(Row, Col) 'Shimmy all successors backwards
                                     Next
                                 Next
                                 TempPos = v 'This is to put the user back into their time(lowercase T) slot
@@ -318,7 +317,7 @@ AccountFound:
                                     HistoryData(DataPos, R) = "0"
                                 Next
                                 HistoryData(DataPos, 0) = Stuff(6 * er + 7)
-                                Doah += TimeString & " (Client) New Client: " & Stuff(6 * er + 7) & "   " & Customer & vbCrLf
+                                Doah += TimeString & " (Client) New Client: " & Stuff(6 * er + 7) & "   " & RemoteAddress & vbCrLf
                             End If
                             DumC(TempPos, 0) = Stuff(6 * er + 7)
                             DumC(TempPos, 1) = Stuff(6 * er + 8)
@@ -332,11 +331,11 @@ AccountFound:
                             End If
                             DumC(TempPos, 6) = DumC(TempPos, 5)
                             DumCs += 1
-                            ISPDelay = True
+                            ClientAdded = True
                         Else
                             Doah += TimeString & " (Client) Too Many Users! Cant add any more (Max is 16) Contact Alex if you want/need more." & vbCrLf
                         End If
-EndLoop1:
+NextEntry:
                     Next
                 End If
                 Exit Try
@@ -373,9 +372,9 @@ EndLoop1:
                     If FirstRun = True Then
                         FirstRun = False
                         SettingsForm.BS3 = False
-                        Invoke(de, "SetupComplete")
+                        Invoke(SettingsCall, "SetupComplete")
                     Else
-                        Invoke(de, "OverRideOK") 'Sub CallSettings(ISP) called to retore the OverRide GroupBox and resume sending DUMMIES
+                        Invoke(SettingsCall, "OverRideOK") 'Sub CallSettings(ISP) called to retore the OverRide GroupBox and resume sending DUMMIES
                     End If
                     MessageBuffer = Nothing
                     Exit Try
@@ -386,13 +385,12 @@ EndLoop1:
                 Doah += TimeString & " Too Many Users! Recieved" & vbCrLf
                 Exit Try
             Else
-                Doah += TimeString & " UnHandled incomming: " & Blah & vbCrLf
+                Doah += TimeString & " UnHandled incomming: " & ReceivedText & vbCrLf
                 Exit Try
             End If
-EndOn3:
-            Dim i As Integer = UDPB.Send(b, b.Length, ParsedRemoteEndpoint)
+SendAnswer:
+            Dim i As Integer = UDPB.Send(Answer, Answer.Length, ParsedRemoteEndpoint)
             TakeOffOut += i + UpOff
-            Dim SA() As String = Stuff
             If Stuff(0) = "History" Then
                 For I2 As Integer = 1 To 15
                     If HistoryData(I2, 0) = Stuff(8) Or HistoryData(I2, 0) = "0" Then
@@ -402,7 +400,7 @@ EndOn3:
                             Next
                         Catch ex As Exception
                             Doah += TimeString & " HistoryReply Error: " & ex.Message & vbCrLf
-                            Doah += "Blah =" & Blah
+                            Doah += "Blah =" & ReceivedText
                         End Try
                         MessageBuffer = Nothing
                         Exit For
@@ -414,19 +412,19 @@ EndOn3:
                 Next
                 Threading.Thread.Sleep(100)
 
-                B2 = System.Text.Encoding.UTF8.GetBytes(Reply)
-                Dim j As Integer = UDPB.Send(B2, B2.Length, ParsedRemoteEndpoint)
+                HistoryAnswer = System.Text.Encoding.UTF8.GetBytes(Reply)
+                Dim j As Integer = UDPB.Send(HistoryAnswer, HistoryAnswer.Length, ParsedRemoteEndpoint)
                 TakeOffOut += j + UpOff
             End If
         Catch ex As Exception
             If UDPbr IsNot Nothing Then
-                Doah += TimeString & " UDP_EndReceive Prob. ErrMsg: " & ErrMsg & " | ex.Message: " & ex.Message & " | " & Customer & vbCrLf & "Blah = " & Blah & vbCrLf
+                Doah += TimeString & " UDP_EndReceive Prob. ErrMsg: " & ErrMsg & " | ex.Message: " & ex.Message & " | " & RemoteAddress & vbCrLf & "Blah = " & ReceivedText & vbCrLf
             End If
         Finally
             If Me.Disposing = False Then
                 Replying = False
-                If Overide = True Then Invoke(de, "ResetAllow")
-                If ISPDelay = True Then Invoke(New EmptyDelegate(AddressOf RefreshProgressbarLables))
+                If AccountChanged = True Then Invoke(SettingsCall, "ResetAllow")
+                If ClientAdded = True Then Invoke(New EmptyDelegate(AddressOf RefreshProgressbarLables))
             End If
         End Try
     End Sub
