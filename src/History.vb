@@ -6,8 +6,7 @@ Public Class History
 
     ''' <summary>
     ''' Indexed as (user, bar, part): part 0 is the segment's top offset inside its bar, part 1 its
-    ''' height in pixels. 16 × 32 × 2 = 1024 elements, which is the count passed to every
-    ''' Array.Clear on it.
+    ''' height in pixels.
     ''' </summary>
     Dim GraphData(0 To 15, 0 To 31, 0 To 1) As Long
     Dim BarHeight(0 To 31) As Long
@@ -104,8 +103,8 @@ Public Class History
 
     Private Sub CalcMonths()
         Dim BiggestBar As Long, TmpDayStat As Long, BarSection As Long
-        Array.Clear(GraphData, 0, 1024)
-        Array.Clear(BarHeight, 0, 32)
+        Array.Clear(GraphData, 0, GraphData.Length)
+        Array.Clear(BarHeight, 0, BarHeight.Length)
         L_Title.Text = "History: Year OverView for " & Me.TheDate.Year.ToString
         For x As Integer = 0 To 11
             For y As Integer = 0 To Me.Users
@@ -193,7 +192,7 @@ Public Class History
 
     Private Sub CalcGraph()
         Dim BiggestBar As Long, TmpDayStat As Long, BarSection As Long, z As Integer
-        Array.Clear(BarHeight, 0, 32)
+        Array.Clear(BarHeight, 0, BarHeight.Length)
         For x As Integer = 0 To Me.Users
             TmpDayStat += Me.Months(x, TheDate.Month - 1)
         Next
@@ -279,7 +278,6 @@ Public Class History
         ' The segment labels sit inside the Blanker bars.
         For Each TmpBar As Control In Me.Controls
             For Each TmpControl As Control In TmpBar.Controls
-                SplitName = New String(0 To 2) {}
                 SplitName = Split(TmpControl.Name, "_")
                 If SplitName(0) = "Label" Then
                     TmpControl.BackColor = hF1.UsersColours(CInt(SplitName(1)))
@@ -290,7 +288,7 @@ Public Class History
 
     Private Sub Label_Click(ByVal sender As Object, ByVal e As EventArgs)
         If ShowYear = True Then
-            Dim TmpName As String = CType(sender, Control).Name, SplitNames() As String = Split(TmpName, "_")
+            Dim SplitNames() As String = Split(CType(sender, Control).Name, "_")
             ShowYear = False
             Button4.Visible = True
             Button1.Visible = True
@@ -298,14 +296,14 @@ Public Class History
             ' Rebuilds the date as the 1st of the clicked month, because CalcGraph uses DayOfYear
             ' as the month's first column.
             Me.TheDate = Date.Parse(Me.TheDate.Year & "/" & SplitNames(2) & "/1")
-            Array.Clear(GraphData, 0, 1024)
+            Array.Clear(GraphData, 0, GraphData.Length)
             Me.CalcGraph()
         End If
     End Sub
 
     Private Sub Label_Hover(ByVal sender As Object, ByVal e As EventArgs)
-        Dim TmpName As String = CType(sender, Control).Name, SplitNames() As String = Split(TmpName, "_")
-        Dim MonthNum As Long, TmpDayStat As Long, TheDateAdd As Date, x As Integer
+        Dim SplitNames() As String = Split(CType(sender, Control).Name, "_")
+        Dim MonthNum As Long, TmpDayStat As Long, x As Integer
         Dim Ending As String
         If ShowYear = False Then
             For x = 0 To Me.Users
@@ -327,7 +325,6 @@ Public Class History
             Me.Label1.Text = SplitNames(2) & Ending & " " & MonthName(TheDate.Month) & ": " & StatStuff(TmpDayStat) & vbNewLine & _
                 hF1.HistoryData(CInt(SplitNames(1)), 0) & ": " & StatStuff(CLng(hF1.HistoryData(CInt(SplitNames(1)), TheDate.DayOfYear - 1 + CInt(SplitNames(2)))))
         Else
-            TheDateAdd = Date.Parse(DateSerial(TheDate.Year, 1, TheDate.DayOfYear - 1))
             For x = 0 To Me.Users
                 MonthNum += Me.Months(x, CInt(SplitNames(2)) - 1)
             Next
@@ -401,7 +398,7 @@ Public Class History
             ShowYear = False
             Button4.Visible = True
             Me.TheDate = TheDate.AddMonths(-1)
-            Array.Clear(GraphData, 0, 1024)
+            Array.Clear(GraphData, 0, GraphData.Length)
             Me.CalcGraph()
         End If
     End Sub
@@ -411,7 +408,7 @@ Public Class History
             ShowYear = False
             Button4.Visible = True
             Me.TheDate = TheDate.AddMonths(1)
-            Array.Clear(GraphData, 0, 1024)
+            Array.Clear(GraphData, 0, GraphData.Length)
             Me.CalcGraph()
         End If
     End Sub
@@ -465,27 +462,27 @@ Public Class History
         If Speedup = 3 Then
             Speedup = 0
             If e.Button = Windows.Forms.MouseButtons.Left Then
-                Dim Aha As Point = Nothing
-                Aha.X = Cursor.Position.X - FrmPozi(0)
-                Aha.Y = Cursor.Position.Y - FrmPozi(1)
+                Dim NewLocation As Point = Nothing
+                NewLocation.X = Cursor.Position.X - FrmPozi(0)
+                NewLocation.Y = Cursor.Position.Y - FrmPozi(1)
                 ' Keeps the window inside the primary screen's working area. Resetting the grab
                 ' offset from the clamped location makes the window follow again as soon as the
                 ' cursor turns back.
-                If Aha.X + Me.Width > Screen.PrimaryScreen.WorkingArea.Right Then
-                    Aha.X = Screen.PrimaryScreen.WorkingArea.Right - Me.Width
-                    FrmPozi(0) = Cursor.Position.X - Aha.X
-                ElseIf Aha.X < 0 Then
-                    Aha.X = 0
-                    FrmPozi(0) = Cursor.Position.X - Aha.X
+                If NewLocation.X + Me.Width > Screen.PrimaryScreen.WorkingArea.Right Then
+                    NewLocation.X = Screen.PrimaryScreen.WorkingArea.Right - Me.Width
+                    FrmPozi(0) = Cursor.Position.X - NewLocation.X
+                ElseIf NewLocation.X < 0 Then
+                    NewLocation.X = 0
+                    FrmPozi(0) = Cursor.Position.X - NewLocation.X
                 End If
-                If Aha.Y + Me.Height > Screen.PrimaryScreen.WorkingArea.Bottom Then
-                    Aha.Y = Screen.PrimaryScreen.WorkingArea.Bottom - Me.Height
-                    FrmPozi(1) = Cursor.Position.Y - Aha.Y
-                ElseIf Aha.Y < 0 Then
-                    Aha.Y = 0
-                    FrmPozi(1) = Cursor.Position.Y - Aha.Y
+                If NewLocation.Y + Me.Height > Screen.PrimaryScreen.WorkingArea.Bottom Then
+                    NewLocation.Y = Screen.PrimaryScreen.WorkingArea.Bottom - Me.Height
+                    FrmPozi(1) = Cursor.Position.Y - NewLocation.Y
+                ElseIf NewLocation.Y < 0 Then
+                    NewLocation.Y = 0
+                    FrmPozi(1) = Cursor.Position.Y - NewLocation.Y
                 End If
-                Me.Location = Aha
+                Me.Location = NewLocation
             End If
             Application.DoEvents()
         End If
