@@ -135,7 +135,7 @@ Partial Public Class Form1
                         'it's overnight and we need those buggers lol
                         If Date.Now < StartTime And Date.Now > EndTime Then
                             'Current time is NOT within the overnight range
-                            GoTo 1
+                            GoTo AddTotals
                         End If
                     Else
                         'if it's an hour range in a day
@@ -144,7 +144,7 @@ Partial Public Class Form1
                         Else
                             'Current time is NOT within the selected hour range
                             'e.g. your LimitWindow is 1AM to 9AM, now it's 11AM that's not within the range
-                            GoTo 1
+                            GoTo AddTotals
                         End If
                     End If
 
@@ -180,7 +180,7 @@ Partial Public Class Form1
                         UpToday += Usec
                     End If
 
-1:
+AddTotals:
                     'this is for limiting what you have access to 
                     'depending on how much your downloaded
                     AllTotal(0) = DownUsed
